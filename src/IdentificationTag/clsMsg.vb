@@ -70,11 +70,11 @@ Public Class clsMsg
     ''' メッセージボックスの表示するボタンを取得する
     ''' </summary>
     ''' <returns>ボタン</returns>
-    Public Property Buttons() As Integer
+    Public Property Buttons() As MessageBoxButtons
         Get
             Return m_intButtons
         End Get
-        Set(ByVal Value As Integer)
+        Set(ByVal Value As MessageBoxButtons)
             m_intButtons = Value
         End Set
     End Property
@@ -83,11 +83,11 @@ Public Class clsMsg
     ''' メッセージボックスのアイコン
     ''' </summary>
     ''' <returns>アイコン</returns>
-    Public Property Icon() As Integer
+    Public Property Icon() As MessageBoxIcon
         Get
             Return m_intIcon
         End Get
-        Set(ByVal Value As Integer)
+        Set(ByVal Value As MessageBoxIcon)
             m_intIcon = Value
         End Set
     End Property
@@ -95,11 +95,11 @@ Public Class clsMsg
     ''' <summary>
     ''' メッセージボックスの既定のボタン
     ''' </summary>
-    Public Property DefBtn() As Integer
+    Public Property DefBtn() As MessageBoxDefaultButton
         Get
             Return m_intDefBtn
         End Get
-        Set(ByVal Value As Integer)
+        Set(ByVal Value As MessageBoxDefaultButton)
             m_intDefBtn = Value
         End Set
     End Property

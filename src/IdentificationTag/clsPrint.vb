@@ -667,7 +667,7 @@ Public Class clsPrintSanEi
         Catch ex As Exception
             m_objMsgInfo.SearchMsg("03017", objMsg)
             objMsg.Msg = objMsg.Msg & Err.Number & "：" & Err.Description
-            m_objCommon.WriteErrLog("clsPrintTEC", "PrintExecute", objMsg.Msg)
+            m_objCommon.WriteErrLog("clsPrintSanEi", "PrintExecute", objMsg.Msg)
             PrintExecute = 1
         End Try
     End Function
