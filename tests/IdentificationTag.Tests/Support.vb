@@ -100,6 +100,10 @@ Friend Class PrinterStandIn
         Loop
     End Function
 
+    Public Sub Clear()
+        File.WriteAllBytes(m_strOut, New Byte() {})
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         If Not m_objSocat.HasExited Then m_objSocat.Kill()
         m_objSocat.WaitForExit()
@@ -115,11 +119,27 @@ Public Class RunningProgram
     Friend ReadOnly Printer As PrinterStandIn
     Friend Form As frmMain
     Private ReadOnly m_objThread As Thread
+    Private ReadOnly m_intScanner As Integer
+
+    <Runtime.InteropServices.DllImport("libc")>
+    Private Shared Function pipe(ByVal fds() As Integer) As Integer
+    End Function
+    <Runtime.InteropServices.DllImport("libc")>
+    Private Shared Function dup2(ByVal oldfd As Integer, ByVal newfd As Integer) As Integer
+    End Function
+    <Runtime.InteropServices.DllImport("libc")>
+    Private Shared Function write(ByVal fd As Integer, ByVal buf() As Byte, ByVal count As IntPtr) As IntPtr
+    End Function
 
     Public Sub New()
         InstallDataFiles()
         Environment.CurrentDirectory = BinFolder
         Printer = New PrinterStandIn(Path.Combine(BinFolder, "COM1"))
+        ' The scanner stand-in reads standard input: a pipe takes its place.
+        Dim fds(1) As Integer
+        pipe(fds)
+        dup2(fds(0), 0)
+        m_intScanner = fds(1)
         m_objThread = New Thread(AddressOf frmMain.Main)
         m_objThread.SetApartmentState(ApartmentState.STA)
         m_objThread.Start()
@@ -128,6 +148,30 @@ Public Class RunningProgram
             Thread.Sleep(100)
             Form = Application.OpenForms.OfType(Of frmMain).FirstOrDefault(Function(f) f.IsHandleCreated AndAlso f.Visible)
         End While
+        ' Application.Exit is counted and kept from ending the program, so that later tests still run.
+        AddHandler Form.FormClosing,
+            Sub(sender, e)
+                If e.CloseReason = CloseReason.ApplicationExitCall Then
+                    ExitRequests += 1
+                    e.Cancel = True
+                End If
+            End Sub
+    End Sub
+
+    Friend ExitRequests As Integer
+
+    ''' <summary>Waits, up to 15 seconds, until done holds on the UI thread.</summary>
+    Friend Sub WaitFor(ByVal done As Func(Of Boolean))
+        Dim dtmLimit = Date.Now.AddSeconds(15)
+        While Not OnUi(done) AndAlso Date.Now < dtmLimit
+            Thread.Sleep(50)
+        End While
+    End Sub
+
+    ''' <summary>Scans a barcode: one line to the scanner stand-in.</summary>
+    Friend Sub Scan(ByVal strBarcode As String)
+        Dim bytes = Encoding.ASCII.GetBytes(strBarcode & vbLf)
+        write(m_intScanner, bytes, New IntPtr(bytes.Length))
     End Sub
 
     ''' <summary>Runs act on the program's UI thread.</summary>
