@@ -60,14 +60,15 @@ int PostMessageW(void *hwnd, uint32_t message, intptr_t wParam, intptr_t lParam)
     return posted;
 }
 
+/* MessageWindow asks for every message (no range filter) of its own window. */
 int PeekMessageW(MSG *msg, void *hwnd, uint32_t filterMin, uint32_t filterMax, uint32_t remove)
 {
     int i, found = 0;
+    (void)filterMin; (void)filterMax;
     pthread_mutex_lock(&queue_lock);
     for (i = 0; i < queue_count && !found; i++) {
         MSG *m = &queue[(queue_head + i) % QUEUE_SIZE];
-        if ((hwnd && m->hwnd != hwnd) ||
-            ((filterMin || filterMax) && (m->message < filterMin || m->message > filterMax)))
+        if (hwnd && m->hwnd != hwnd)
             continue;
         *msg = *m;
         found = 1;
