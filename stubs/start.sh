@@ -14,7 +14,7 @@ mkdir -p "$app"
 for file in "$root"/src/bin/Debug/net48/*; do
   case "$(basename "$file")" in
     SetupInfo.xml) [ -e "$app/SetupInfo.xml" ] || cp "$file" "$app/" ;;
-    *) cp -a "$file" "$app/" ;;
+    *) cp -a --remove-destination "$file" "$app/" ;;
   esac
 done
 port=$(sed -n 's/.*<PRINT .*PortName="\([^"]*\)".*/\1/p' "$app/SetupInfo.xml")
