@@ -56,6 +56,7 @@ Partial Class frmSetting
         '
         'cmbSelectPrinter
         '
+        Me.cmbSelectPrinter.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cmbSelectPrinter.Font = New System.Drawing.Font("Tahoma", 9.0!, System.Drawing.FontStyle.Regular)
         Me.cmbSelectPrinter.Items.Add("DaVinci（新盛インダストリーズ）")
         Me.cmbSelectPrinter.Items.Add("B-EP2DL（東芝TEC）")
@@ -117,6 +118,7 @@ Partial Class frmSetting
         '
         'cmbCOMPortSelect
         '
+        Me.cmbCOMPortSelect.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cmbCOMPortSelect.Font = New System.Drawing.Font("Tahoma", 9.0!, System.Drawing.FontStyle.Regular)
         Me.cmbCOMPortSelect.Items.Add("COM1")
         Me.cmbCOMPortSelect.Items.Add("COM2")

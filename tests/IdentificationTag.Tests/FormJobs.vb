@@ -195,9 +195,20 @@ Public Class FormJobs
                     Dim objSetting = DirectCast(objForm, frmSetting)
                     strShown = objSetting.lblSelectedPrinter.Text & "/" & objSetting.lblCOMPortSetting.Text
                     objSetting.cmbSelectPrinter.SelectedIndex = 2
-                    objSetting.cmbCOMPortSelect.SelectedIndex = 2
-                    objSetting.btnSet.PerformClick()
-                    objSetting.Close()
+                    ' The port is chosen with the keyboard: a click into its box, two down arrows and Enter.
+                    Dim objAt = objSetting.cmbCOMPortSelect.PointToScreen(New Point(20, 10))
+                    Using objKeys = Process.Start("xdotool", String.Format("mousemove {0} {1} click 1 key Down Down Return", objAt.X, objAt.Y))
+                        Dim dtmSettled = Date.Now.AddSeconds(1)
+                        While Not objKeys.HasExited OrElse Date.Now < dtmSettled
+                            Application.DoEvents()
+                        End While
+                    End Using
+                    ' The dialog is closed even when 設定 throws, so that a failure does not hang the run.
+                    Try
+                        objSetting.btnSet.PerformClick()
+                    Finally
+                        objSetting.Close()
+                    End Try
                 End Sub)
             Assert.Equal("DaVinci（新盛インダストリーズ）/COM1", strShown)
             Assert.Equal(2, lstTexts.Count)
