@@ -148,6 +148,8 @@ Public Class RunningProgram
             Thread.Sleep(100)
             Form = Application.OpenForms.OfType(Of frmMain).FirstOrDefault(Function(f) f.IsHandleCreated AndAlso f.Visible)
         End While
+        ' Mono shows the form before frmMain_Load has run: the printer name, shown last, marks its end.
+        WaitFor(Function() Form.lblSelectedPrinter.Text <> "")
         ' Application.Exit is counted and kept from ending the program, so that later tests still run.
         AddHandler Form.FormClosing,
             Sub(sender, e)
