@@ -34,10 +34,11 @@ fi
 MONO_IOMAP=all LD_PRELOAD="$root/src/bin/Debug/net48/libptyioctl.so" mono IdentificationTag.exe <&0 & program=$!
 # Application.Exit called inside a modal dialog (the settings dialog's 設定) closes every window under
 # Mono but leaves the main message loop running: once no window is left on the display, the program
-# is ended here, as it ends on the device.
+# is ended here, as it ends on the device. A window closing during the search makes xdotool fail with
+# an X error and list nothing: its error text counts as a window, so that this does not end the program.
 shown=
 while kill -0 $program 2>/dev/null; do
-  if [ -n "$(xdotool search --onlyvisible --name . 2>/dev/null)" ]; then shown=1
+  if [ -n "$(xdotool search --onlyvisible --name . 2>&1)" ]; then shown=1
   elif [ -n "$shown" ]; then kill $program; fi
   sleep 1
 done
