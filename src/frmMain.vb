@@ -582,6 +582,7 @@ EXIT_FUNCTION:
 
                     '新盛
                     m_objPrintShinsei.Data = m_objData
+                    If Not m_objPrintShinsei.Port.IsOpen Then m_objPrintShinsei.Open(objMsg)
                     ' The printer class receives m_objData, not the text in the boxes. Amount
                     ' edits reach it only through txtAmount_LostFocus, and the comment only
                     ' through txtComment_LostFocus.
@@ -591,9 +592,8 @@ EXIT_FUNCTION:
                         MessageBox.Show(objMsg.Msg, objMsg.Caption, objMsg.Buttons, objMsg.Icon, objMsg.DefBtn)
                         m_objCommon.WriteErrLog(Me.Name, "btnPrint_Click", objMsg.Msg)
 
-                        ' Open is called only in Initialize. After a failed print closes the port
-                        ' here, it stays closed until the app is started again, and each later
-                        ' print goes through this same path.
+                        ' A failed print closes the port here. The next print opens it again
+                        ' before sending.
                         intRtn = m_objPrintShinsei.Close(objMsg)
                         If intRtn <> 0 Then
                             MessageBox.Show(objMsg.Msg, objMsg.Caption, objMsg.Buttons, objMsg.Icon, objMsg.DefBtn)
@@ -609,6 +609,7 @@ EXIT_FUNCTION:
                 Case 1
                     'TEC
                     m_objPrintTEC.Data = m_objData
+                    If Not m_objPrintTEC.Port.IsOpen Then m_objPrintTEC.Open(objMsg)
                     intRtn = m_objPrintTEC.PrintExecute(objMsg)
 
                     If intRtn <> 0 Then
@@ -629,6 +630,7 @@ EXIT_FUNCTION:
                 Case 2
                     'SATO
                     m_objPrintSATO.Data = m_objData
+                    If Not m_objPrintSATO.Port.IsOpen Then m_objPrintSATO.Open(objMsg)
                     intRtn = m_objPrintSATO.PrintExecute(objMsg)
 
                     If intRtn <> 0 Then
@@ -649,6 +651,7 @@ EXIT_FUNCTION:
                 Case 3
                     '三栄電機
                     m_objPrintSanEi.Data = m_objData
+                    If Not m_objPrintSanEi.Port.IsOpen Then m_objPrintSanEi.Open(objMsg)
                     intRtn = m_objPrintSanEi.PrintExecute(objMsg)
 
                     If intRtn <> 0 Then

@@ -161,7 +161,7 @@ Public Class FormJobs
     End Sub
 
     <Fact>
-    Public Sub Step10_FailedPrintShowsItAndClosesThePort()
+    Public Sub Step10_FailedPrintShowsItAndTheNextPrintOpensThePortAgain()
         Typed("49012345670012")
         Dim objOpen = Printer().Port
         Dim objUnplugged As New SerialPort(Path.Combine(BinFolder, "COM9"))
@@ -175,6 +175,11 @@ Public Class FormJobs
             Assert.StartsWith(MsgText("03017"), lstTexts(0))
             Assert.False(objUnplugged.IsOpen)
             Assert.True(OnUi(Function() m_objForm.btnPrint.Enabled))
+            ' Plugged in again, the printer takes the next print.
+            Using objPrinter As New PrinterStandIn(objUnplugged.PortName)
+                Assert.Empty(Ui(Sub() m_objForm.btnPrint.PerformClick()))
+                Assert.Contains("A10001", Sjis(objPrinter.Received("JOBE")))
+            End Using
         Finally
             Printer().Port = objOpen
         End Try
