@@ -446,9 +446,10 @@ EXIT_FUNCTION:
                     objMsg.Icon = vbExclamation
                     objMsg.DefBtn = vbDefaultButton1
                     MessageBox.Show(objMsg.Msg, objMsg.Caption, objMsg.Buttons, objMsg.Icon, objMsg.DefBtn)
-                    ' Application.Exit returns to this handler. Initialize and the rest of Load
-                    ' below still run afterwards.
+                    ' Application.Exit returns to this handler, so Load ends here, before
+                    ' Initialize opens the scanner and the printer port.
                     Application.Exit()
+                    Exit Sub
                 End If
             End If
             m_objCommon.WriteEventLog(Me.Name, "frmMain_Load", "フォームロードイベント開始", 2)

@@ -265,8 +265,10 @@ Public Class FormJobs
                               objSecond.Show()
                           End Sub)
         OnUi(Sub() objSecond.Dispose())
-        Assert.Equal("すでに起動しています。", lstTexts(0))
+        Assert.Equal({"すでに起動しています。"}, lstTexts)
         Assert.Equal(intExits + 1, m_objProgram.ExitRequests)
+        ' The refused copy leaves the printer port to the first.
+        Assert.False(DirectCast(PrivateField(objSecond, "m_objPrintShinsei"), clsPrintShinsei).Port.IsOpen)
     End Sub
 
     <Fact>
