@@ -1008,6 +1008,7 @@ EXIT_FUNCTION:
             objSettingForm.strSetPrinter = Me.m_objSetupInfo.PrintKind
             objSettingForm.strSetPort = Me.m_objSetupInfo.PortName
             objSettingForm.ShowDialog()
+            objSettingForm.Dispose()
         End If
     End Sub
 

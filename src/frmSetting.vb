@@ -40,7 +40,7 @@ Public Class frmSetting
     Private Sub frmSetting_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' The printer is stored as an index from 0 to 3 into the four entries added below. Any
         ' other value ends the program.
-        If sPrinter >= 0 And sPrinter <= 3 Then
+        If IsNumeric(sPrinter) AndAlso (sPrinter >= 0 And sPrinter <= 3) Then
             ' The entries are re-added in the designer's order, which must stay in step with the
             ' stored index.
             cmbSelectPrinter.Items.Clear()
@@ -61,7 +61,7 @@ Public Class frmSetting
         ' The port must read "COM" followed by one digit from 1 to 9.
         If sPort.Length = 4 Then
             If (sPort.StartsWith("COM")) Then
-                If ((sPort.Remove(0, 3) >= 1) And (sPort.Remove(0, 3) <= 9)) Then
+                If IsNumeric(sPort.Remove(0, 3)) AndAlso ((sPort.Remove(0, 3) >= 1) And (sPort.Remove(0, 3) <= 9)) Then
                     lblCOMPortSetting.Text = sPort
                     ' COM1 to COM9 sit at indices 0 to 8, so "COM5" gives index 4.
                     cmbCOMPortSelect.SelectedIndex = sPort.Remove(0, 3) - 1
