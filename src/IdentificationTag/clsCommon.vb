@@ -134,7 +134,7 @@ Public Class clsCommon
     Private Function WriteLog(ByVal strFilePath As String, ByVal strFileName As String, ByVal strWriteString As String)
         Dim strNowDateTime As DateTime
         Dim objSjisEnc As System.Text.Encoding
-        Dim sw As StreamWriter
+        Dim sw As StreamWriter = Nothing
         Dim strWriteData As String
         Dim strPath As String
         strWriteData = ""
@@ -151,7 +151,7 @@ Public Class clsCommon
             System.IO.Directory.CreateDirectory(strFilePath)
             strPath = strFilePath & strFileName
             ' True opens the file in append mode, so earlier lines are kept.
-            sw = New System.IO.StreamWriter(strPath, True)
+            sw = New System.IO.StreamWriter(strPath, True, objSjisEnc)
             '書き込む
             sw.WriteLine(strWriteData)
             '閉じる
@@ -159,6 +159,8 @@ Public Class clsCommon
             WriteLog = E_RtnValue.DEF_OK
         Catch ex As Exception
             WriteLog = E_RtnValue.DEF_NG
+            ' A failed write still closes the file, so it is not left open.
+            If Not sw Is Nothing Then sw.Dispose()
         End Try
     End Function
 

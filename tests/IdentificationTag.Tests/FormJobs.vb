@@ -278,6 +278,6 @@ Public Class FormJobs
         OnUi(Sub() m_objForm.Close())
         Assert.False(Printer().Port.IsOpen)
         Assert.False(Keyboard().Enabled)
-        Assert.Contains("フォームクローズイベント終了", File.ReadAllText(AppFolder & "EventLog\" & Format(Date.Now, "yyyyMMdd") & "_Event.log"))
+        Assert.Contains("フォームクローズイベント終了", Sjis(File.ReadAllBytes(AppFolder & "EventLog\" & Format(Date.Now, "yyyyMMdd") & "_Event.log")))
     End Sub
 End Class

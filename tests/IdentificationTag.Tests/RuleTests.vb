@@ -104,10 +104,10 @@ Public Class LogTests
         Assert.Equal(0, objCommon.WriteEventLog("LogTests", "Level3", strMark, 3))
         Assert.Equal(0, objCommon.WriteErrLog("LogTests", "Error", strMark))
         Dim strDay = Format(Date.Now, "yyyyMMdd")
-        Dim strEvents = File.ReadAllText(AppFolder & "EventLog\" & strDay & "_Event.log")
+        Dim strEvents = Sjis(File.ReadAllBytes(AppFolder & "EventLog\" & strDay & "_Event.log"))
         Assert.Contains("クラス名：LogTests メソッド／イベント名：Level2 メソッド／イベント内容：" & strMark, strEvents)
         Assert.DoesNotContain("Level3 メソッド／イベント内容：" & strMark, strEvents)
         Assert.Contains("クラス名：LogTests メソッド／イベント名：Error エラー内容：" & strMark,
-                        File.ReadAllText(AppFolder & "ErrorLog\" & strDay & "_Error.log"))
+                        Sjis(File.ReadAllBytes(AppFolder & "ErrorLog\" & strDay & "_Error.log")))
     End Sub
 End Class
