@@ -61,7 +61,7 @@ Public Class clsCommon
     'Msgファイル名
     Public Const DEF_MSG_FILE_NAME As String = "Message.xml"
 
-    Public Const DEF_DB_CONNECTION As String = "Data Source=db-server.example\SQLEXPRESS;Initial Catalog=IdentificationTag;Persist Security Info=True;User ID=sa;Password=<password>;Connection Timeout=10"
+    'DB接続文字列（ログインを含む）は SetupInfo.xml の DB Connection（clsSetupInfo.DbConnection）
 
 #Region "プロパティ"
 

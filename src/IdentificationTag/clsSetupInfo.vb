@@ -37,6 +37,7 @@ Namespace IdentificationTag
         Private m_strParity As String = ""                        'パリティ情報
         Private m_strDataBits As String = ""                      'データビット情報
         Private m_strStopBits As String = ""                      'ストップビット情報
+        Private m_strDbConnection As String = ""                  'DB接続文字列
 
         Private m_objCommon As New clsCommon                    '共通クラス
         Private m_objMsgInfo As New clsMsgInfo                  'メッセージ情報クラス
@@ -176,6 +177,15 @@ Namespace IdentificationTag
             End Set
         End Property
 
+        Public Property DbConnection() As String
+            Get
+                Return (m_strDbConnection)
+            End Get
+            Set(ByVal Value As String)
+                m_strDbConnection = Value
+            End Set
+        End Property
+
         Public Property MsgInfo() As clsMsgInfo
             Get
                 Return (m_objMsgInfo)
@@ -202,6 +212,7 @@ Namespace IdentificationTag
             Dim ndPanelBackColor As XmlNode
             Dim ndLOG As XmlNode
             Dim ndPRINT As XmlNode
+            Dim ndDB As XmlNode
 
             Try
                 Dim eleRoot As XmlElement
@@ -256,6 +267,8 @@ Namespace IdentificationTag
                 m_strParity = m_objCommon.GetAttrStr(ndPRINT, "Parity")
                 m_strDataBits = m_objCommon.GetAttrStr(ndPRINT, "DataBits")
                 m_strStopBits = m_objCommon.GetAttrStr(ndPRINT, "StopBits")
+                ndDB = eleRoot.GetElementsByTagName("DB")(0)
+                m_strDbConnection = m_objCommon.GetAttrStr(ndDB, "Connection")
 
                 Return (0)
             Catch ex As Exception
