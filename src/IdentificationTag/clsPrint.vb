@@ -173,7 +173,7 @@ Public Class clsPrint
         ' time.
         System.Threading.Thread.Sleep(33)
     End Sub
-    Protected Sub Command1(ByVal strCommand As String)
+    Protected Sub CommandNoCrLf(ByVal strCommand As String)
         '文字列送信 CRLFなし
         Debug.WriteLine(strCommand)
         m_objPort.Write(strCommand)
@@ -291,8 +291,8 @@ Public Class clsPrintSanEi
             CommandByte(byteSizeNormal)
 
             '改行
-            Command1(vbCr)
-            Command1(vbCr)
+            CommandNoCrLf(vbCr)
+            CommandNoCrLf(vbCr)
 
             ReDim byteHorizontalfeed(1)
             byteHorizontalfeed(0) = &H13
@@ -374,7 +374,7 @@ Public Class clsPrintSanEi
             ReDim byteHtml(MidashiByte.Length)
             ChangeSJIS_ByteCode(MidashiByte, byteHtml)
             CommandByte(byteHtml)
-            Command1(vbCr)
+            CommandNoCrLf(vbCr)
 
             CommandByte(byteHorizontalMove)
 
@@ -393,7 +393,7 @@ Public Class clsPrintSanEi
             ReDim byteHtml(MidashiByte.Length)
             ChangeSJIS_ByteCode(MidashiByte, byteHtml)
             CommandByte(byteHtml)
-            Command1(vbCr)
+            CommandNoCrLf(vbCr)
 
             CommandByte(byteHorizontalMove)
 
@@ -426,7 +426,7 @@ Public Class clsPrintSanEi
             ReDim byteHtml(MidashiByte.Length)
             ChangeSJIS_ByteCode(MidashiByte, byteHtml)
             CommandByte(byteHtml)
-            Command1(vbCr)
+            CommandNoCrLf(vbCr)
 
             CommandByte(byteHorizontalMove)
 
@@ -437,7 +437,7 @@ Public Class clsPrintSanEi
             ReDim byteHtml(MidashiByte.Length)
             ChangeSJIS_ByteCode(MidashiByte, byteHtml)
             CommandByte(byteHtml)
-            Command1(vbCr)
+            CommandNoCrLf(vbCr)
 
             CommandByte(byteHorizontalMove)
 
@@ -464,7 +464,7 @@ Public Class clsPrintSanEi
             ReDim byteHtml(MidashiByte.Length)
             ChangeSJIS_ByteCode(MidashiByte, byteHtml)
             CommandByte(byteHtml)
-            Command1(vbCr)
+            CommandNoCrLf(vbCr)
 
             CommandByte(byteHorizontalMove)
 
@@ -496,7 +496,7 @@ Public Class clsPrintSanEi
             ReDim byteHtml(MidashiByte.Length)
             ChangeSJIS_ByteCode(MidashiByte, byteHtml)
             CommandByte(byteHtml)
-            Command1(vbCr)
+            CommandNoCrLf(vbCr)
 
             CommandByte(byteHorizontalMove)
 
@@ -507,7 +507,7 @@ Public Class clsPrintSanEi
             ReDim byteHtml(MidashiByte.Length)
             ChangeSJIS_ByteCode(MidashiByte, byteHtml)
             CommandByte(byteHtml)
-            Command1(vbCr)
+            CommandNoCrLf(vbCr)
 
             CommandByte(byteHorizontalMove)
 
@@ -545,7 +545,7 @@ Public Class clsPrintSanEi
             ReDim byteHtml(MidashiByte.Length)
             ChangeSJIS_ByteCode(MidashiByte, byteHtml)
             CommandByte(byteHtml)
-            Command1(vbCr)
+            CommandNoCrLf(vbCr)
             CommandByte(byteHorizontalMove)
 
             CommandByte(byteVerticalfeed)
@@ -651,7 +651,7 @@ Public Class clsPrintSanEi
             ReDim byteHtml(MidashiByte.Length)
             ChangeSJIS_ByteCode(MidashiByte, byteHtml)
             CommandByte(byteHtml)
-            Command1(vbCr)
+            CommandNoCrLf(vbCr)
 
             '用紙送り
             ReDim byteAntiStatic(2)
@@ -714,15 +714,15 @@ Public Class clsPrintSATO
             System.Threading.Thread.Sleep(10)
 
             '初期化
-            Command1(Chr(27) & "A")
+            CommandNoCrLf(Chr(27) & "A")
             ' CInt(n).ToString.Trim gives the number with no padding, so this sends ESC "H120".
-            Command1(Chr(27) & "H" & CInt(120).ToString.Trim)
-            Command1(Chr(27) & "V" & CInt(0).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "H" & CInt(120).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "V" & CInt(0).ToString.Trim)
 
             'ラベル設定
-            Command1(Chr(27) & "L0202")
+            CommandNoCrLf(Chr(27) & "L0202")
 
-            Command1(Chr(27) & "K2B")
+            CommandNoCrLf(Chr(27) & "K2B")
 
             '見出し
             strCommand = "現品票"
@@ -733,150 +733,150 @@ Public Class clsPrintSATO
             CommandByte(byteCommand)
 
             'コマンドエリア設定
-            Command1(Chr(27) & "L0101")
-            Command1(Chr(27) & "H" & CInt(16).ToString.Trim)
-            Command1(Chr(27) & "V" & CInt(48).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "L0101")
+            CommandNoCrLf(Chr(27) & "H" & CInt(16).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "V" & CInt(48).ToString.Trim)
             ' The box lines below are drawn from the H and V position set just before each one.
             ' Keep each H/V pair directly before the drawing command it belongs to.
-            Command1(Chr(27) & "FW0404V" & CInt(320).ToString.Trim & "H" & CInt(352).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "FW0404V" & CInt(320).ToString.Trim & "H" & CInt(352).ToString.Trim)
 
             '基本設定
-            Command1(Chr(27) & "H" & CInt(16).ToString.Trim)
-            Command1(Chr(27) & "V" & CInt(80).ToString.Trim)
-            Command1(Chr(27) & "FW04H" & CInt(352).ToString.Trim)
-            Command1(Chr(27) & "H" & CInt(16).ToString.Trim)
-            Command1(Chr(27) & "V" & CInt(112).ToString.Trim)
-            Command1(Chr(27) & "FW04H" & CInt(352).ToString.Trim)
-            Command1(Chr(27) & "H" & CInt(16).ToString.Trim)
-            Command1(Chr(27) & "V" & CInt(176).ToString.Trim)
-            Command1(Chr(27) & "FW04H" & CInt(352).ToString.Trim)
-            Command1(Chr(27) & "H" & CInt(16).ToString.Trim)
-            Command1(Chr(27) & "V" & CInt(208).ToString.Trim)
-            Command1(Chr(27) & "FW04H" & CInt(352).ToString.Trim)
-            Command1(Chr(27) & "H" & CInt(16).ToString.Trim)
-            Command1(Chr(27) & "V" & CInt(264).ToString.Trim)
-            Command1(Chr(27) & "FW04H" & CInt(352).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "H" & CInt(16).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "V" & CInt(80).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "FW04H" & CInt(352).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "H" & CInt(16).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "V" & CInt(112).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "FW04H" & CInt(352).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "H" & CInt(16).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "V" & CInt(176).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "FW04H" & CInt(352).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "H" & CInt(16).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "V" & CInt(208).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "FW04H" & CInt(352).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "H" & CInt(16).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "V" & CInt(264).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "FW04H" & CInt(352).ToString.Trim)
 
-            Command1(Chr(27) & "H" & CInt(120).ToString.Trim)
-            Command1(Chr(27) & "V" & CInt(48).ToString.Trim)
-            Command1(Chr(27) & "FW02V" & CInt(64).ToString.Trim)
-            Command1(Chr(27) & "H" & CInt(120).ToString.Trim)
-            Command1(Chr(27) & "V" & CInt(176).ToString.Trim)
-            Command1(Chr(27) & "FW02V" & CInt(32).ToString.Trim)
-            Command1(Chr(27) & "H" & CInt(176).ToString.Trim)
-            Command1(Chr(27) & "V" & CInt(264).ToString.Trim)
-            Command1(Chr(27) & "FW02V" & CInt(104).ToString.Trim)
-            Command1(Chr(27) & "H" & CInt(176).ToString.Trim)
-            Command1(Chr(27) & "V" & CInt(288).ToString.Trim)
-            Command1(Chr(27) & "FW04H" & CInt(192).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "H" & CInt(120).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "V" & CInt(48).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "FW02V" & CInt(64).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "H" & CInt(120).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "V" & CInt(176).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "FW02V" & CInt(32).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "H" & CInt(176).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "V" & CInt(264).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "FW02V" & CInt(104).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "H" & CInt(176).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "V" & CInt(288).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "FW04H" & CInt(192).ToString.Trim)
 
 
-            Command1(Chr(27) & "H" & CInt(272).ToString.Trim)
-            Command1(Chr(27) & "V" & CInt(288).ToString.Trim)
-            Command1(Chr(27) & "FW02V" & CInt(80).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "H" & CInt(272).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "V" & CInt(288).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "FW02V" & CInt(80).ToString.Trim)
 
-            Command1(Chr(27) & "H" & CInt(24).ToString.Trim)
-            Command1(Chr(27) & "V" & CInt(56).ToString.Trim)
-            Command1(Chr(27) & "K1D")
+            CommandNoCrLf(Chr(27) & "H" & CInt(24).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "V" & CInt(56).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "K1D")
             strCommand = "商品コード"
             ReDim byteCommand(strCommand.Length)
             ChangeSJIS_ByteCode(strCommand, byteCommand)
             CommandByte(byteCommand)
 
-            Command1(Chr(27) & "H" & CInt(24).ToString.Trim)
-            Command1(Chr(27) & "V" & CInt(88).ToString.Trim)
-            Command1(Chr(27) & "K1D")
+            CommandNoCrLf(Chr(27) & "H" & CInt(24).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "V" & CInt(88).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "K1D")
             strCommand = "メーカー"
             ReDim byteCommand(strCommand.Length)
             ChangeSJIS_ByteCode(strCommand, byteCommand)
             CommandByte(byteCommand)
 
-            Command1(Chr(27) & "H" & CInt(24).ToString.Trim)
-            Command1(Chr(27) & "V" & CInt(120).ToString.Trim)
-            Command1(Chr(27) & "K1D")
+            CommandNoCrLf(Chr(27) & "H" & CInt(24).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "V" & CInt(120).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "K1D")
             strCommand = "品名"
             ReDim byteCommand(strCommand.Length)
             ChangeSJIS_ByteCode(strCommand, byteCommand)
             CommandByte(byteCommand)
 
-            Command1(Chr(27) & "H" & CInt(24).ToString.Trim)
-            Command1(Chr(27) & "V" & CInt(184).ToString.Trim)
-            Command1(Chr(27) & "K1D")
+            CommandNoCrLf(Chr(27) & "H" & CInt(24).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "V" & CInt(184).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "K1D")
             strCommand = "数　量"
             ReDim byteCommand(strCommand.Length)
             ChangeSJIS_ByteCode(strCommand, byteCommand)
             CommandByte(byteCommand)
 
 
-            Command1(Chr(27) & "H" & CInt(24).ToString.Trim)
-            Command1(Chr(27) & "V" & CInt(216).ToString.Trim)
-            Command1(Chr(27) & "K1D")
+            CommandNoCrLf(Chr(27) & "H" & CInt(24).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "V" & CInt(216).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "K1D")
             strCommand = "コメント"
             ReDim byteCommand(strCommand.Length)
             ChangeSJIS_ByteCode(strCommand, byteCommand)
             CommandByte(byteCommand)
 
-            Command1(Chr(27) & "H" & CInt(248).ToString.Trim)
-            Command1(Chr(27) & "V" & CInt(272).ToString.Trim)
-            Command1(Chr(27) & "K1D")
+            CommandNoCrLf(Chr(27) & "H" & CInt(248).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "V" & CInt(272).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "K1D")
             strCommand = "検品印"
             ReDim byteCommand(strCommand.Length)
             ChangeSJIS_ByteCode(strCommand, byteCommand)
             CommandByte(byteCommand)
 
-            Command1(Chr(27) & "H" & CInt(104).ToString.Trim)
-            Command1(Chr(27) & "V" & CInt(368).ToString.Trim)
-            Command1(Chr(27) & "K1D")
+            CommandNoCrLf(Chr(27) & "H" & CInt(104).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "V" & CInt(368).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "K1D")
             strCommand = "サンプル商会"
             ReDim byteCommand(strCommand.Length)
             ChangeSJIS_ByteCode(strCommand, byteCommand)
             CommandByte(byteCommand)
 
-            Command1(Chr(27) & "H" & CInt(128).ToString.Trim)
-            Command1(Chr(27) & "V" & CInt(56).ToString.Trim)
-            Command1(Chr(27) & "K8D")
+            CommandNoCrLf(Chr(27) & "H" & CInt(128).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "V" & CInt(56).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "K8D")
             strCommand = m_objData.CompanyNo
             ReDim byteCommand(strCommand.Length)
             ChangeSJIS_ByteCode(strCommand, byteCommand)
             CommandByte(byteCommand)
 
-            Command1(Chr(27) & "H" & CInt(128).ToString.Trim)
-            Command1(Chr(27) & "V" & CInt(88).ToString.Trim)
-            Command1(Chr(27) & "K8D")
+            CommandNoCrLf(Chr(27) & "H" & CInt(128).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "V" & CInt(88).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "K8D")
             strCommand = m_objData.MakerName
             ReDim byteCommand(strCommand.Length)
             ChangeSJIS_ByteCode(strCommand, byteCommand)
             CommandByte(byteCommand)
 
-            Command1(Chr(27) & "H" & CInt(80).ToString.Trim)
-            Command1(Chr(27) & "V" & CInt(136).ToString.Trim)
-            Command1(Chr(27) & "K8D")
+            CommandNoCrLf(Chr(27) & "H" & CInt(80).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "V" & CInt(136).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "K8D")
             strCommand = m_objData.ProductName
             ReDim byteCommand(strCommand.Length)
             ChangeSJIS_ByteCode(strCommand, byteCommand)
             CommandByte(byteCommand)
 
-            Command1(Chr(27) & "H" & CInt(128).ToString.Trim)
-            Command1(Chr(27) & "V" & CInt(184).ToString.Trim)
-            Command1(Chr(27) & "K8D")
+            CommandNoCrLf(Chr(27) & "H" & CInt(128).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "V" & CInt(184).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "K8D")
             strCommand = m_objData.Amount.ToString
             ReDim byteCommand(strCommand.Length)
             ChangeSJIS_ByteCode(strCommand, byteCommand)
             CommandByte(byteCommand)
 
 
-            Command1(Chr(27) & "H" & CInt(80).ToString.Trim)
-            Command1(Chr(27) & "V" & CInt(240).ToString.Trim)
-            Command1(Chr(27) & "K8D")
+            CommandNoCrLf(Chr(27) & "H" & CInt(80).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "V" & CInt(240).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "K8D")
             strCommand = m_objData.Comment
             ReDim byteCommand(strCommand.Length)
             ChangeSJIS_ByteCode(strCommand, byteCommand)
             CommandByte(byteCommand)
 
             'バーコード設定
-            Command1(Chr(27) & "H" & CInt(48).ToString.Trim)
-            Command1(Chr(27) & "V" & CInt(272).ToString.Trim)
-            Command1(Chr(27) & "2D30,H,02,0,0")
+            CommandNoCrLf(Chr(27) & "H" & CInt(48).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "V" & CInt(272).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "2D30,H,02,0,0")
             ' The fields are joined with commas and nothing is escaped, so a comma inside Comment
             ' cannot be told apart from a separator. For example, CompanyNo "A1", Amount 5 and
             ' Comment "ok" give "A1,5," & ArrivalDate & ",ok".
@@ -886,10 +886,10 @@ Public Class clsPrintSATO
             ' The count after "DN" is the Shift_JIS byte count, not the character count. Each
             ' full-width character is 2 bytes, so ten ASCII characters plus two kanji gives 14. It
             ' must come from byteCommand after conversion.
-            Command1(Chr(27) & "DN" & byteCommand.Length.ToString.Trim & ",")
+            CommandNoCrLf(Chr(27) & "DN" & byteCommand.Length.ToString.Trim & ",")
             CommandByte(byteCommand)
-            Command1(Chr(27) & "Q1")
-            Command1(Chr(27) & "Z")
+            CommandNoCrLf(Chr(27) & "Q1")
+            CommandNoCrLf(Chr(27) & "Z")
 
             ' Waits 500 ms after Z is sent before returning.
             System.Threading.Thread.Sleep(500)

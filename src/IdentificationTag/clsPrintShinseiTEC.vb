@@ -162,31 +162,31 @@ Namespace IdentificationTag
 
                 ' Every command is framed as ESC, body, LF, NUL. ChangeSJIS_ByteCode adds the same
                 ' framing around the text records.
-                Command1(ChrW(&H1B) + "M;A" + ControlChars.Lf + ControlChars.NullChar)
-                Command1(ChrW(&H1B) + "D0400,0480,0400" + ControlChars.Lf + ControlChars.NullChar)
-                Command1(ChrW(&H1B) + "C" + ControlChars.Lf + ControlChars.NullChar)
+                CommandNoCrLf(ChrW(&H1B) + "M;A" + ControlChars.Lf + ControlChars.NullChar)
+                CommandNoCrLf(ChrW(&H1B) + "D0400,0480,0400" + ControlChars.Lf + ControlChars.NullChar)
+                CommandNoCrLf(ChrW(&H1B) + "C" + ControlChars.Lf + ControlChars.NullChar)
 
                 'ケース
-                Command1(ChrW(&H1B) + "LC;0030,0050,0450,0330,1,1" + ControlChars.Lf + ControlChars.NullChar)
+                CommandNoCrLf(ChrW(&H1B) + "LC;0030,0050,0450,0330,1,1" + ControlChars.Lf + ControlChars.NullChar)
                 ' Same layout as the other printer class on this printer's grid. Inside the box
                 ' from (30,50) to (450,330), rules at y=80, 110, 160, 190 and 240 make rows 30,
                 ' 30, 50, 30, 50 and 90 high.
-                Command1(ChrW(&H1B) + "LC;0030,0080,0450,0080,0,1" + ControlChars.Lf + ControlChars.NullChar)
-                Command1(ChrW(&H1B) + "LC;0030,0110,0450,0110,0,1" + ControlChars.Lf + ControlChars.NullChar)
-                Command1(ChrW(&H1B) + "LC;0030,0160,0450,0160,0,1" + ControlChars.Lf + ControlChars.NullChar)
-                Command1(ChrW(&H1B) + "LC;0030,0190,0450,0190,0,1" + ControlChars.Lf + ControlChars.NullChar)
-                Command1(ChrW(&H1B) + "LC;0030,0240,0450,0240,0,1" + ControlChars.Lf + ControlChars.NullChar)
+                CommandNoCrLf(ChrW(&H1B) + "LC;0030,0080,0450,0080,0,1" + ControlChars.Lf + ControlChars.NullChar)
+                CommandNoCrLf(ChrW(&H1B) + "LC;0030,0110,0450,0110,0,1" + ControlChars.Lf + ControlChars.NullChar)
+                CommandNoCrLf(ChrW(&H1B) + "LC;0030,0160,0450,0160,0,1" + ControlChars.Lf + ControlChars.NullChar)
+                CommandNoCrLf(ChrW(&H1B) + "LC;0030,0190,0450,0190,0,1" + ControlChars.Lf + ControlChars.NullChar)
+                CommandNoCrLf(ChrW(&H1B) + "LC;0030,0240,0450,0240,0,1" + ControlChars.Lf + ControlChars.NullChar)
                 ' Here and below, x=170 divides label from value in the product code, maker and
                 ' quantity rows. x=250, y=270 and x=350 split the bottom block into QR area, stamp
                 ' heading and two boxes.
-                Command1(ChrW(&H1B) + "LC;0250,0270,0450,0270,0,1" + ControlChars.Lf + ControlChars.NullChar)
-                Command1(ChrW(&H1B) + "LC;0170,0050,0170,0110,0,1" + ControlChars.Lf + ControlChars.NullChar)
-                Command1(ChrW(&H1B) + "LC;0170,0160,0170,0190,0,1" + ControlChars.Lf + ControlChars.NullChar)
-                Command1(ChrW(&H1B) + "LC;0250,0240,0250,0330,0,1" + ControlChars.Lf + ControlChars.NullChar)
-                Command1(ChrW(&H1B) + "LC;0350,0270,0350,0330,0,1" + ControlChars.Lf + ControlChars.NullChar)
+                CommandNoCrLf(ChrW(&H1B) + "LC;0250,0270,0450,0270,0,1" + ControlChars.Lf + ControlChars.NullChar)
+                CommandNoCrLf(ChrW(&H1B) + "LC;0170,0050,0170,0110,0,1" + ControlChars.Lf + ControlChars.NullChar)
+                CommandNoCrLf(ChrW(&H1B) + "LC;0170,0160,0170,0190,0,1" + ControlChars.Lf + ControlChars.NullChar)
+                CommandNoCrLf(ChrW(&H1B) + "LC;0250,0240,0250,0330,0,1" + ControlChars.Lf + ControlChars.NullChar)
+                CommandNoCrLf(ChrW(&H1B) + "LC;0350,0270,0350,0330,0,1" + ControlChars.Lf + ControlChars.NullChar)
 
                 'データ登録
-                Command1(ChrW(&H1B) + "PC001;0190,0040,1,1,W,00,B" + ControlChars.Lf + ControlChars.NullChar)
+                CommandNoCrLf(ChrW(&H1B) + "PC001;0190,0040,1,1,W,00,B" + ControlChars.Lf + ControlChars.NullChar)
                 ' Each PCnnn field line is followed by the RCnnn record carrying its text. Keep
                 ' the two numbers equal when adding or moving a field.
                 strMessage = ""
@@ -198,80 +198,80 @@ Namespace IdentificationTag
                 ChangeSJIS_ByteCode(strMessage, byteCommand)
                 CommandByte(byteCommand)
 
-                Command1(ChrW(&H1B) + "PC002;0040,0075,05,05,W,00,B" + ControlChars.Lf + ControlChars.NullChar)
+                CommandNoCrLf(ChrW(&H1B) + "PC002;0040,0075,05,05,W,00,B" + ControlChars.Lf + ControlChars.NullChar)
                 strMessage = "RC002;商品コード"
                 ReDim byteCommand(strMessage.Length)
                 ChangeSJIS_ByteCode(strMessage, byteCommand)
                 CommandByte(byteCommand)
 
-                Command1(ChrW(&H1B) + "PC003;0040,0105,05,05,W,00,B" + ControlChars.Lf + ControlChars.NullChar)
+                CommandNoCrLf(ChrW(&H1B) + "PC003;0040,0105,05,05,W,00,B" + ControlChars.Lf + ControlChars.NullChar)
                 strMessage = "RC003;メーカー"
                 ReDim byteCommand(strMessage.Length)
                 ChangeSJIS_ByteCode(strMessage, byteCommand)
                 CommandByte(byteCommand)
 
-                Command1(ChrW(&H1B) + "PC004;0040,0135,05,05,W,00,B" + ControlChars.Lf + ControlChars.NullChar)
+                CommandNoCrLf(ChrW(&H1B) + "PC004;0040,0135,05,05,W,00,B" + ControlChars.Lf + ControlChars.NullChar)
                 strMessage = "RC004;品名"
                 ReDim byteCommand(strMessage.Length)
                 ChangeSJIS_ByteCode(strMessage, byteCommand)
                 CommandByte(byteCommand)
 
-                Command1(ChrW(&H1B) + "PC005;0040,0185,05,05,W,00,B" + ControlChars.Lf + ControlChars.NullChar)
+                CommandNoCrLf(ChrW(&H1B) + "PC005;0040,0185,05,05,W,00,B" + ControlChars.Lf + ControlChars.NullChar)
                 strMessage = "RC005;数　　量"
                 ReDim byteCommand(strMessage.Length)
                 ChangeSJIS_ByteCode(strMessage, byteCommand)
                 CommandByte(byteCommand)
 
-                Command1(ChrW(&H1B) + "PC006;0040,0215,05,05,W,00,B" + ControlChars.Lf + ControlChars.NullChar)
+                CommandNoCrLf(ChrW(&H1B) + "PC006;0040,0215,05,05,W,00,B" + ControlChars.Lf + ControlChars.NullChar)
                 strMessage = "RC006;コメント"
                 ReDim byteCommand(strMessage.Length)
                 ChangeSJIS_ByteCode(strMessage, byteCommand)
                 CommandByte(byteCommand)
 
-                Command1(ChrW(&H1B) + "PC007;0320,0265,05,05,W,00,B" + ControlChars.Lf + ControlChars.NullChar)
+                CommandNoCrLf(ChrW(&H1B) + "PC007;0320,0265,05,05,W,00,B" + ControlChars.Lf + ControlChars.NullChar)
                 strMessage = "RC007;検品印"
                 ReDim byteCommand(strMessage.Length)
                 ChangeSJIS_ByteCode(strMessage, byteCommand)
                 CommandByte(byteCommand)
 
-                Command1(ChrW(&H1B) + "PC008;0150,0360,05,05,W,00,B" + ControlChars.Lf + ControlChars.NullChar)
+                CommandNoCrLf(ChrW(&H1B) + "PC008;0150,0360,05,05,W,00,B" + ControlChars.Lf + ControlChars.NullChar)
                 strMessage = "RC008;サンプル商事"
                 ReDim byteCommand(strMessage.Length)
                 ChangeSJIS_ByteCode(strMessage, byteCommand)
                 CommandByte(byteCommand)
 
-                Command1(ChrW(&H1B) + "PC009;0180,0075,05,05,W,00,B" + ControlChars.Lf + ControlChars.NullChar)
+                CommandNoCrLf(ChrW(&H1B) + "PC009;0180,0075,05,05,W,00,B" + ControlChars.Lf + ControlChars.NullChar)
                 strMessage = "RC009;" + m_objData.CompanyNo
                 ReDim byteCommand(strMessage.Length)
                 ChangeSJIS_ByteCode(strMessage, byteCommand)
                 CommandByte(byteCommand)
 
-                Command1(ChrW(&H1B) + "PC010;0180,0105,05,05,W,00,B" + ControlChars.Lf + ControlChars.NullChar)
+                CommandNoCrLf(ChrW(&H1B) + "PC010;0180,0105,05,05,W,00,B" + ControlChars.Lf + ControlChars.NullChar)
                 strMessage = "RC010;" + m_objData.MakerName
                 ReDim byteCommand(strMessage.Length)
                 ChangeSJIS_ByteCode(strMessage, byteCommand)
                 CommandByte(byteCommand)
 
-                Command1(ChrW(&H1B) + "PC011;0110,0155,05,05,W,00,B" + ControlChars.Lf + ControlChars.NullChar)
+                CommandNoCrLf(ChrW(&H1B) + "PC011;0110,0155,05,05,W,00,B" + ControlChars.Lf + ControlChars.NullChar)
                 strMessage = "RC011;" + m_objData.ProductName
                 ReDim byteCommand(strMessage.Length)
                 ChangeSJIS_ByteCode(strMessage, byteCommand)
                 CommandByte(byteCommand)
 
-                Command1(ChrW(&H1B) + "PC012;0180,0185,05,05,W,00,B" + ControlChars.Lf + ControlChars.NullChar)
+                CommandNoCrLf(ChrW(&H1B) + "PC012;0180,0185,05,05,W,00,B" + ControlChars.Lf + ControlChars.NullChar)
                 strMessage = "RC012;" + m_objData.Amount.ToString
                 ReDim byteCommand(strMessage.Length)
                 ChangeSJIS_ByteCode(strMessage, byteCommand)
                 CommandByte(byteCommand)
 
-                Command1(ChrW(&H1B) + "PC013;0110,0235,05,05,W,00,B" + ControlChars.Lf + ControlChars.NullChar)
+                CommandNoCrLf(ChrW(&H1B) + "PC013;0110,0235,05,05,W,00,B" + ControlChars.Lf + ControlChars.NullChar)
                 strMessage = "RC013;" + m_objData.Comment
                 ReDim byteCommand(strMessage.Length)
                 ChangeSJIS_ByteCode(strMessage, byteCommand)
                 CommandByte(byteCommand)
 
                 '二次元バーコード
-                Command1(ChrW(&H1B) + "XB01;0110,0250,T,M,02,A,0" + ControlChars.Lf + ControlChars.NullChar)
+                CommandNoCrLf(ChrW(&H1B) + "XB01;0110,0250,T,M,02,A,0" + ControlChars.Lf + ControlChars.NullChar)
                 ' The QR record carries the payload built at the top and is Shift_JIS-encoded like
                 ' the text records.
                 strMessage = "RB01;" + strPrintData
@@ -281,7 +281,7 @@ Namespace IdentificationTag
 
 
                 'プリント実行
-                Command1(ChrW(&H1B) + "XS;I,0001,0002C1010" + ControlChars.Lf + ControlChars.NullChar)
+                CommandNoCrLf(ChrW(&H1B) + "XS;I,0001,0002C1010" + ControlChars.Lf + ControlChars.NullChar)
 
                 ' As in the other class, waits 500 ms after the print command before returning 0.
                 Thread.Sleep(500)
