@@ -715,9 +715,8 @@ Public Class clsPrintSATO
 
             '初期化
             CommandNoCrLf(Chr(27) & "A")
-            ' CInt(n).ToString.Trim gives the number with no padding, so this sends ESC "H120".
-            CommandNoCrLf(Chr(27) & "H" & CInt(120).ToString.Trim)
-            CommandNoCrLf(Chr(27) & "V" & CInt(0).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "H" & 120)
+            CommandNoCrLf(Chr(27) & "V" & 0)
 
             'ラベル設定
             CommandNoCrLf(Chr(27) & "L0202")
@@ -734,73 +733,73 @@ Public Class clsPrintSATO
 
             'コマンドエリア設定
             CommandNoCrLf(Chr(27) & "L0101")
-            CommandNoCrLf(Chr(27) & "H" & CInt(16).ToString.Trim)
-            CommandNoCrLf(Chr(27) & "V" & CInt(48).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "H" & 16)
+            CommandNoCrLf(Chr(27) & "V" & 48)
             ' The box lines below are drawn from the H and V position set just before each one.
             ' Keep each H/V pair directly before the drawing command it belongs to.
-            CommandNoCrLf(Chr(27) & "FW0404V" & CInt(320).ToString.Trim & "H" & CInt(352).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "FW0404V" & 320 & "H" & 352)
 
             '基本設定
-            CommandNoCrLf(Chr(27) & "H" & CInt(16).ToString.Trim)
-            CommandNoCrLf(Chr(27) & "V" & CInt(80).ToString.Trim)
-            CommandNoCrLf(Chr(27) & "FW04H" & CInt(352).ToString.Trim)
-            CommandNoCrLf(Chr(27) & "H" & CInt(16).ToString.Trim)
-            CommandNoCrLf(Chr(27) & "V" & CInt(112).ToString.Trim)
-            CommandNoCrLf(Chr(27) & "FW04H" & CInt(352).ToString.Trim)
-            CommandNoCrLf(Chr(27) & "H" & CInt(16).ToString.Trim)
-            CommandNoCrLf(Chr(27) & "V" & CInt(176).ToString.Trim)
-            CommandNoCrLf(Chr(27) & "FW04H" & CInt(352).ToString.Trim)
-            CommandNoCrLf(Chr(27) & "H" & CInt(16).ToString.Trim)
-            CommandNoCrLf(Chr(27) & "V" & CInt(208).ToString.Trim)
-            CommandNoCrLf(Chr(27) & "FW04H" & CInt(352).ToString.Trim)
-            CommandNoCrLf(Chr(27) & "H" & CInt(16).ToString.Trim)
-            CommandNoCrLf(Chr(27) & "V" & CInt(264).ToString.Trim)
-            CommandNoCrLf(Chr(27) & "FW04H" & CInt(352).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "H" & 16)
+            CommandNoCrLf(Chr(27) & "V" & 80)
+            CommandNoCrLf(Chr(27) & "FW04H" & 352)
+            CommandNoCrLf(Chr(27) & "H" & 16)
+            CommandNoCrLf(Chr(27) & "V" & 112)
+            CommandNoCrLf(Chr(27) & "FW04H" & 352)
+            CommandNoCrLf(Chr(27) & "H" & 16)
+            CommandNoCrLf(Chr(27) & "V" & 176)
+            CommandNoCrLf(Chr(27) & "FW04H" & 352)
+            CommandNoCrLf(Chr(27) & "H" & 16)
+            CommandNoCrLf(Chr(27) & "V" & 208)
+            CommandNoCrLf(Chr(27) & "FW04H" & 352)
+            CommandNoCrLf(Chr(27) & "H" & 16)
+            CommandNoCrLf(Chr(27) & "V" & 264)
+            CommandNoCrLf(Chr(27) & "FW04H" & 352)
 
-            CommandNoCrLf(Chr(27) & "H" & CInt(120).ToString.Trim)
-            CommandNoCrLf(Chr(27) & "V" & CInt(48).ToString.Trim)
-            CommandNoCrLf(Chr(27) & "FW02V" & CInt(64).ToString.Trim)
-            CommandNoCrLf(Chr(27) & "H" & CInt(120).ToString.Trim)
-            CommandNoCrLf(Chr(27) & "V" & CInt(176).ToString.Trim)
-            CommandNoCrLf(Chr(27) & "FW02V" & CInt(32).ToString.Trim)
-            CommandNoCrLf(Chr(27) & "H" & CInt(176).ToString.Trim)
-            CommandNoCrLf(Chr(27) & "V" & CInt(264).ToString.Trim)
-            CommandNoCrLf(Chr(27) & "FW02V" & CInt(104).ToString.Trim)
-            CommandNoCrLf(Chr(27) & "H" & CInt(176).ToString.Trim)
-            CommandNoCrLf(Chr(27) & "V" & CInt(288).ToString.Trim)
-            CommandNoCrLf(Chr(27) & "FW04H" & CInt(192).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "H" & 120)
+            CommandNoCrLf(Chr(27) & "V" & 48)
+            CommandNoCrLf(Chr(27) & "FW02V" & 64)
+            CommandNoCrLf(Chr(27) & "H" & 120)
+            CommandNoCrLf(Chr(27) & "V" & 176)
+            CommandNoCrLf(Chr(27) & "FW02V" & 32)
+            CommandNoCrLf(Chr(27) & "H" & 176)
+            CommandNoCrLf(Chr(27) & "V" & 264)
+            CommandNoCrLf(Chr(27) & "FW02V" & 104)
+            CommandNoCrLf(Chr(27) & "H" & 176)
+            CommandNoCrLf(Chr(27) & "V" & 288)
+            CommandNoCrLf(Chr(27) & "FW04H" & 192)
 
 
-            CommandNoCrLf(Chr(27) & "H" & CInt(272).ToString.Trim)
-            CommandNoCrLf(Chr(27) & "V" & CInt(288).ToString.Trim)
-            CommandNoCrLf(Chr(27) & "FW02V" & CInt(80).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "H" & 272)
+            CommandNoCrLf(Chr(27) & "V" & 288)
+            CommandNoCrLf(Chr(27) & "FW02V" & 80)
 
-            CommandNoCrLf(Chr(27) & "H" & CInt(24).ToString.Trim)
-            CommandNoCrLf(Chr(27) & "V" & CInt(56).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "H" & 24)
+            CommandNoCrLf(Chr(27) & "V" & 56)
             CommandNoCrLf(Chr(27) & "K1D")
             strCommand = "商品コード"
             ReDim byteCommand(strCommand.Length)
             ChangeSJIS_ByteCode(strCommand, byteCommand)
             CommandByte(byteCommand)
 
-            CommandNoCrLf(Chr(27) & "H" & CInt(24).ToString.Trim)
-            CommandNoCrLf(Chr(27) & "V" & CInt(88).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "H" & 24)
+            CommandNoCrLf(Chr(27) & "V" & 88)
             CommandNoCrLf(Chr(27) & "K1D")
             strCommand = "メーカー"
             ReDim byteCommand(strCommand.Length)
             ChangeSJIS_ByteCode(strCommand, byteCommand)
             CommandByte(byteCommand)
 
-            CommandNoCrLf(Chr(27) & "H" & CInt(24).ToString.Trim)
-            CommandNoCrLf(Chr(27) & "V" & CInt(120).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "H" & 24)
+            CommandNoCrLf(Chr(27) & "V" & 120)
             CommandNoCrLf(Chr(27) & "K1D")
             strCommand = "品名"
             ReDim byteCommand(strCommand.Length)
             ChangeSJIS_ByteCode(strCommand, byteCommand)
             CommandByte(byteCommand)
 
-            CommandNoCrLf(Chr(27) & "H" & CInt(24).ToString.Trim)
-            CommandNoCrLf(Chr(27) & "V" & CInt(184).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "H" & 24)
+            CommandNoCrLf(Chr(27) & "V" & 184)
             CommandNoCrLf(Chr(27) & "K1D")
             strCommand = "数　量"
             ReDim byteCommand(strCommand.Length)
@@ -808,56 +807,56 @@ Public Class clsPrintSATO
             CommandByte(byteCommand)
 
 
-            CommandNoCrLf(Chr(27) & "H" & CInt(24).ToString.Trim)
-            CommandNoCrLf(Chr(27) & "V" & CInt(216).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "H" & 24)
+            CommandNoCrLf(Chr(27) & "V" & 216)
             CommandNoCrLf(Chr(27) & "K1D")
             strCommand = "コメント"
             ReDim byteCommand(strCommand.Length)
             ChangeSJIS_ByteCode(strCommand, byteCommand)
             CommandByte(byteCommand)
 
-            CommandNoCrLf(Chr(27) & "H" & CInt(248).ToString.Trim)
-            CommandNoCrLf(Chr(27) & "V" & CInt(272).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "H" & 248)
+            CommandNoCrLf(Chr(27) & "V" & 272)
             CommandNoCrLf(Chr(27) & "K1D")
             strCommand = "検品印"
             ReDim byteCommand(strCommand.Length)
             ChangeSJIS_ByteCode(strCommand, byteCommand)
             CommandByte(byteCommand)
 
-            CommandNoCrLf(Chr(27) & "H" & CInt(104).ToString.Trim)
-            CommandNoCrLf(Chr(27) & "V" & CInt(368).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "H" & 104)
+            CommandNoCrLf(Chr(27) & "V" & 368)
             CommandNoCrLf(Chr(27) & "K1D")
             strCommand = "サンプル商会"
             ReDim byteCommand(strCommand.Length)
             ChangeSJIS_ByteCode(strCommand, byteCommand)
             CommandByte(byteCommand)
 
-            CommandNoCrLf(Chr(27) & "H" & CInt(128).ToString.Trim)
-            CommandNoCrLf(Chr(27) & "V" & CInt(56).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "H" & 128)
+            CommandNoCrLf(Chr(27) & "V" & 56)
             CommandNoCrLf(Chr(27) & "K8D")
             strCommand = m_objData.CompanyNo
             ReDim byteCommand(strCommand.Length)
             ChangeSJIS_ByteCode(strCommand, byteCommand)
             CommandByte(byteCommand)
 
-            CommandNoCrLf(Chr(27) & "H" & CInt(128).ToString.Trim)
-            CommandNoCrLf(Chr(27) & "V" & CInt(88).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "H" & 128)
+            CommandNoCrLf(Chr(27) & "V" & 88)
             CommandNoCrLf(Chr(27) & "K8D")
             strCommand = m_objData.MakerName
             ReDim byteCommand(strCommand.Length)
             ChangeSJIS_ByteCode(strCommand, byteCommand)
             CommandByte(byteCommand)
 
-            CommandNoCrLf(Chr(27) & "H" & CInt(80).ToString.Trim)
-            CommandNoCrLf(Chr(27) & "V" & CInt(136).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "H" & 80)
+            CommandNoCrLf(Chr(27) & "V" & 136)
             CommandNoCrLf(Chr(27) & "K8D")
             strCommand = m_objData.ProductName
             ReDim byteCommand(strCommand.Length)
             ChangeSJIS_ByteCode(strCommand, byteCommand)
             CommandByte(byteCommand)
 
-            CommandNoCrLf(Chr(27) & "H" & CInt(128).ToString.Trim)
-            CommandNoCrLf(Chr(27) & "V" & CInt(184).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "H" & 128)
+            CommandNoCrLf(Chr(27) & "V" & 184)
             CommandNoCrLf(Chr(27) & "K8D")
             strCommand = m_objData.Amount.ToString
             ReDim byteCommand(strCommand.Length)
@@ -865,8 +864,8 @@ Public Class clsPrintSATO
             CommandByte(byteCommand)
 
 
-            CommandNoCrLf(Chr(27) & "H" & CInt(80).ToString.Trim)
-            CommandNoCrLf(Chr(27) & "V" & CInt(240).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "H" & 80)
+            CommandNoCrLf(Chr(27) & "V" & 240)
             CommandNoCrLf(Chr(27) & "K8D")
             strCommand = m_objData.Comment
             ReDim byteCommand(strCommand.Length)
@@ -874,8 +873,8 @@ Public Class clsPrintSATO
             CommandByte(byteCommand)
 
             'バーコード設定
-            CommandNoCrLf(Chr(27) & "H" & CInt(48).ToString.Trim)
-            CommandNoCrLf(Chr(27) & "V" & CInt(272).ToString.Trim)
+            CommandNoCrLf(Chr(27) & "H" & 48)
+            CommandNoCrLf(Chr(27) & "V" & 272)
             CommandNoCrLf(Chr(27) & "2D30,H,02,0,0")
             ' The fields are joined with commas and nothing is escaped, so a comma inside Comment
             ' cannot be told apart from a separator. For example, CompanyNo "A1", Amount 5 and
@@ -886,7 +885,7 @@ Public Class clsPrintSATO
             ' The count after "DN" is the Shift_JIS byte count, not the character count. Each
             ' full-width character is 2 bytes, so ten ASCII characters plus two kanji gives 14. It
             ' must come from byteCommand after conversion.
-            CommandNoCrLf(Chr(27) & "DN" & byteCommand.Length.ToString.Trim & ",")
+            CommandNoCrLf(Chr(27) & "DN" & byteCommand.Length & ",")
             CommandByte(byteCommand)
             CommandNoCrLf(Chr(27) & "Q1")
             CommandNoCrLf(Chr(27) & "Z")
