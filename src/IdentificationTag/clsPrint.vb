@@ -220,11 +220,9 @@ Public Class clsPrintSanEi
     ''' feed.
     ''' </summary>
     Public Function PrintExecute(ByRef objMsg As clsMsg) As Integer
-        Dim byteHtml() As Byte
+        Dim byteLine() As Byte
         PrintExecute = 1
         Try
-            '印刷データにはCRを使わない
-            Dim rawStr As String = m_objData.CompanyNo & "," & m_objData.Amount.ToString & "," & m_objData.ArrivalDate & "," & m_objData.Comment
             'Commandテキスト
             System.Threading.Thread.Sleep(10)
             Dim byteInit() As Byte
@@ -232,7 +230,7 @@ Public Class clsPrintSanEi
             Dim byteFont() As Byte
             Dim byteSizeDouble() As Byte
             Dim byteSizeNormal() As Byte
-            Dim byteAntiStatic() As Byte
+            Dim bytePaperFeed() As Byte
             Dim byteHorizontalfeed() As Byte
             Dim byteHorizontalMove() As Byte
             Dim bytePlusMove() As Byte
@@ -271,14 +269,13 @@ Public Class clsPrintSanEi
 
             CommandByte(byteSizeDouble)
 
-            Dim MidashiByte As String
-            MidashiByte = ""
-            MidashiByte = "　　　　　　現品票"
+            Dim strLine As String
+            strLine = "　　　　　　現品票"
             ' This ReDim is replaced inside ChangeSJIS_ByteCode. The bytes sent are the Shift_JIS
-            ' encoding of MidashiByte.
-            ReDim byteHtml(MidashiByte.Length)
-            ChangeSJIS_ByteCode(MidashiByte, byteHtml)
-            CommandByte(byteHtml)
+            ' encoding of strLine.
+            ReDim byteLine(strLine.Length)
+            ChangeSJIS_ByteCode(strLine, byteLine)
+            CommandByte(byteLine)
 
 
             ReDim byteSizeNormal(2)
@@ -370,10 +367,10 @@ Public Class clsPrintSanEi
             ' Each padded label is 12 full-width characters (24 Shift_JIS bytes), so the values
             ' after it start at the same column on every line. Keep new labels at the same width.
             ' ProductName and Comment go on their own line after 4 full-width spaces.
-            MidashiByte = "　商品コード　　　　　　" & m_objData.CompanyNo
-            ReDim byteHtml(MidashiByte.Length)
-            ChangeSJIS_ByteCode(MidashiByte, byteHtml)
-            CommandByte(byteHtml)
+            strLine = "　商品コード　　　　　　" & m_objData.CompanyNo
+            ReDim byteLine(strLine.Length)
+            ChangeSJIS_ByteCode(strLine, byteLine)
+            CommandByte(byteLine)
             CommandNoCrLf(vbCr)
 
             CommandByte(byteHorizontalMove)
@@ -389,10 +386,10 @@ Public Class clsPrintSanEi
             CommandByte(byteVerticalfeed)
             CommandByte(byteVerticalfeed)
             CommandByte(byteVerticalfeed)
-            MidashiByte = "　メーカー　　　　　　　" & m_objData.MakerName
-            ReDim byteHtml(MidashiByte.Length)
-            ChangeSJIS_ByteCode(MidashiByte, byteHtml)
-            CommandByte(byteHtml)
+            strLine = "　メーカー　　　　　　　" & m_objData.MakerName
+            ReDim byteLine(strLine.Length)
+            ChangeSJIS_ByteCode(strLine, byteLine)
+            CommandByte(byteLine)
             CommandNoCrLf(vbCr)
 
             CommandByte(byteHorizontalMove)
@@ -422,10 +419,10 @@ Public Class clsPrintSanEi
             CommandByte(byteVerticalfeed)
             CommandByte(byteVerticalfeed)
             CommandByte(byteVerticalfeed)
-            MidashiByte = "　品　名　　　　　　　　"
-            ReDim byteHtml(MidashiByte.Length)
-            ChangeSJIS_ByteCode(MidashiByte, byteHtml)
-            CommandByte(byteHtml)
+            strLine = "　品　名　　　　　　　　"
+            ReDim byteLine(strLine.Length)
+            ChangeSJIS_ByteCode(strLine, byteLine)
+            CommandByte(byteLine)
             CommandNoCrLf(vbCr)
 
             CommandByte(byteHorizontalMove)
@@ -433,10 +430,10 @@ Public Class clsPrintSanEi
             CommandByte(byteVerticalfeed)
             CommandByte(byteVerticalfeed)
             CommandByte(byteVerticalfeed)
-            MidashiByte = "　　　　" & m_objData.ProductName
-            ReDim byteHtml(MidashiByte.Length)
-            ChangeSJIS_ByteCode(MidashiByte, byteHtml)
-            CommandByte(byteHtml)
+            strLine = "　　　　" & m_objData.ProductName
+            ReDim byteLine(strLine.Length)
+            ChangeSJIS_ByteCode(strLine, byteLine)
+            CommandByte(byteLine)
             CommandNoCrLf(vbCr)
 
             CommandByte(byteHorizontalMove)
@@ -460,10 +457,10 @@ Public Class clsPrintSanEi
             CommandByte(byteVerticalfeed)
             CommandByte(byteVerticalfeed)
 
-            MidashiByte = "　数　量　　　　　　　　" & m_objData.Amount.ToString
-            ReDim byteHtml(MidashiByte.Length)
-            ChangeSJIS_ByteCode(MidashiByte, byteHtml)
-            CommandByte(byteHtml)
+            strLine = "　数　量　　　　　　　　" & m_objData.Amount.ToString
+            ReDim byteLine(strLine.Length)
+            ChangeSJIS_ByteCode(strLine, byteLine)
+            CommandByte(byteLine)
             CommandNoCrLf(vbCr)
 
             CommandByte(byteHorizontalMove)
@@ -492,10 +489,10 @@ Public Class clsPrintSanEi
             CommandByte(byteVerticalfeed)
             CommandByte(byteVerticalfeed)
             CommandByte(byteVerticalfeed)
-            MidashiByte = "　コメント　　　　　　　"
-            ReDim byteHtml(MidashiByte.Length)
-            ChangeSJIS_ByteCode(MidashiByte, byteHtml)
-            CommandByte(byteHtml)
+            strLine = "　コメント　　　　　　　"
+            ReDim byteLine(strLine.Length)
+            ChangeSJIS_ByteCode(strLine, byteLine)
+            CommandByte(byteLine)
             CommandNoCrLf(vbCr)
 
             CommandByte(byteHorizontalMove)
@@ -503,10 +500,10 @@ Public Class clsPrintSanEi
             CommandByte(byteVerticalfeed)
             CommandByte(byteVerticalfeed)
             CommandByte(byteVerticalfeed)
-            MidashiByte = "　　　　" & m_objData.Comment
-            ReDim byteHtml(MidashiByte.Length)
-            ChangeSJIS_ByteCode(MidashiByte, byteHtml)
-            CommandByte(byteHtml)
+            strLine = "　　　　" & m_objData.Comment
+            ReDim byteLine(strLine.Length)
+            ChangeSJIS_ByteCode(strLine, byteLine)
+            CommandByte(byteLine)
             CommandNoCrLf(vbCr)
 
             CommandByte(byteHorizontalMove)
@@ -541,10 +538,10 @@ Public Class clsPrintSanEi
             CommandByte(byteVerticalfeed)
             CommandByte(byteVerticalfeed)
             CommandByte(byteVerticalfeed)
-            MidashiByte = "　　　　　　　　　　　　　　　　　　　　　　　検品印"
-            ReDim byteHtml(MidashiByte.Length)
-            ChangeSJIS_ByteCode(MidashiByte, byteHtml)
-            CommandByte(byteHtml)
+            strLine = "　　　　　　　　　　　　　　　　　　　　　　　検品印"
+            ReDim byteLine(strLine.Length)
+            ChangeSJIS_ByteCode(strLine, byteLine)
+            CommandByte(byteLine)
             CommandNoCrLf(vbCr)
             CommandByte(byteHorizontalMove)
 
@@ -647,18 +644,18 @@ Public Class clsPrintSanEi
             byteMinus(1) = &H2D
             CommandByte(byteMinus)
 
-            MidashiByte = "　　　　　　　　　　　サンプル商会"
-            ReDim byteHtml(MidashiByte.Length)
-            ChangeSJIS_ByteCode(MidashiByte, byteHtml)
-            CommandByte(byteHtml)
+            strLine = "　　　　　　　　　　　サンプル商会"
+            ReDim byteLine(strLine.Length)
+            ChangeSJIS_ByteCode(strLine, byteLine)
+            CommandByte(byteLine)
             CommandNoCrLf(vbCr)
 
             '用紙送り
-            ReDim byteAntiStatic(2)
-            byteAntiStatic(0) = &H1B
-            byteAntiStatic(1) = &H4A
-            byteAntiStatic(2) = &H87
-            CommandByte(byteAntiStatic)
+            ReDim bytePaperFeed(2)
+            bytePaperFeed(0) = &H1B
+            bytePaperFeed(1) = &H4A
+            bytePaperFeed(2) = &H87
+            CommandByte(bytePaperFeed)
 
             ' Waits 500 ms after the last send before the function returns.
             System.Threading.Thread.Sleep(500)
@@ -698,7 +695,7 @@ Public Class clsPrintSATO
 
     ''' <summary>
     ''' Builds the label with ESC-prefixed text commands. Positions are sent as H and V values, then
-    ''' the box lines, fixed labels, field values, a 2D code of rawStr, and finally Q1 and Z.
+    ''' the box lines, fixed labels, field values, a 2D code of strPrintData, and finally Q1 and Z.
     ''' </summary>
     Public Function PrintExecute(ByRef objMsg As clsMsg) As Integer
         PrintExecute = 1
@@ -708,7 +705,7 @@ Public Class clsPrintSATO
 
         Try
             '印刷データにはCRを使わない
-            Dim rawStr As String = m_objData.CompanyNo & "," & m_objData.Amount.ToString & "," & m_objData.ArrivalDate & "," & m_objData.Comment
+            Dim strPrintData As String = m_objData.CompanyNo & "," & m_objData.Amount.ToString & "," & m_objData.ArrivalDate & "," & m_objData.Comment
             'Commandテキスト
 
             System.Threading.Thread.Sleep(10)
@@ -879,7 +876,7 @@ Public Class clsPrintSATO
             ' The fields are joined with commas and nothing is escaped, so a comma inside Comment
             ' cannot be told apart from a separator. For example, CompanyNo "A1", Amount 5 and
             ' Comment "ok" give "A1,5," & ArrivalDate & ",ok".
-            strCommand = rawStr
+            strCommand = strPrintData
             ReDim byteCommand(strCommand.Length)
             ChangeSJIS_ByteCode(strCommand, byteCommand)
             ' The count after "DN" is the Shift_JIS byte count, not the character count. Each

@@ -189,7 +189,6 @@ Namespace IdentificationTag
                 CommandNoCrLf(ChrW(&H1B) + "PC001;0190,0040,1,1,W,00,B" + ControlChars.Lf + ControlChars.NullChar)
                 ' Each PCnnn field line is followed by the RCnnn record carrying its text. Keep
                 ' the two numbers equal when adding or moving a field.
-                strMessage = ""
                 strMessage = "RC001;現品票"
                 ReDim byteCommand(strMessage.Length)
                 ' The array is replaced by the encoded bytes, so its length is the Shift_JIS byte
