@@ -107,7 +107,7 @@ Public Class frmMain
             BcdSetHWND(HandleWindow.Hwnd)
 
             'システムメッセージ情報読込処理
-            strMsgXml = "\Program Files\IdentificationTag\Message.xml"
+            strMsgXml = clsCommon.DEF_APP_FOLDER & "\" & clsCommon.DEF_MSG_FILE_NAME
             ' Message info is loaded first because every other class is handed it to build its
             ' messages. An early failure leaves the return value at 1, with objMsg as the loader
             ' filled it.
@@ -129,7 +129,7 @@ Public Class frmMain
             m_objCheck.MsgInfo = m_objMsgInfo
 
             'セットアップ情報ファイル読込処理
-            strSetupInfoXml = "\Program Files\IdentificationTag\SetupInfo.xml"
+            strSetupInfoXml = clsCommon.DEF_APP_FOLDER & "\" & clsCommon.DEF_SETUP_FILE_NAME
             ' The setup must be read before LogWriteFlag, the colours and the printer Select
             ' below, since all of them use its values.
             intRtn = m_objSetupInfo.LoadSetupInfoData(strSetupInfoXml, objMsg)
@@ -140,7 +140,7 @@ Public Class frmMain
             m_objCommon.LogWriteFlag = m_objSetupInfo.LogWriteFlag
 
             '商品マスタファイル読込
-            strProductInfoXml = "\Program Files\IdentificationTag\ProductInfo.xml"
+            strProductInfoXml = clsCommon.DEF_APP_FOLDER & "\" & clsCommon.DEF_PRODUCTINFO_FILE_NAME
             ' The product master is read once at start-up. SearchData uses it for every scan after
             ' this, and a failure here stops Initialize before any printer is opened.
             intRtn = m_objProductInfo.LoadProductInfoData(strProductInfoXml, objMsg)
@@ -431,7 +431,7 @@ EXIT_FUNCTION:
             m_objMsgInfo = New clsMsgInfo
             m_objCheck = New clsCheck
 
-            m_objCommon.WriteEventLog(Me.Name, "frmMain_Load", "アプリケーション開始", 1)
+            m_objCommon.WriteEventLog(Me.Name, "frmMain_Load", "アプリケーション開始", clsCommon.E_LogWriteFlag.DEF_APP)
 
             '他に起動していないかのチェック
             If CreateMutex(IntPtr.Zero, True, Reflection.Assembly.GetExecutingAssembly().GetName().Name) <> 0 Then
@@ -452,7 +452,7 @@ EXIT_FUNCTION:
                     Exit Sub
                 End If
             End If
-            m_objCommon.WriteEventLog(Me.Name, "frmMain_Load", "フォームロードイベント開始", 2)
+            m_objCommon.WriteEventLog(Me.Name, "frmMain_Load", "フォームロードイベント開始", clsCommon.E_LogWriteFlag.DEF_FORM)
 
             '初期化処理
             intRtn = Initialize(objMsg)
@@ -469,7 +469,7 @@ EXIT_FUNCTION:
             '現在使用設定されているプリンタ表示
             dspSelectedPrinter(m_objSetupInfo.PrintKind)
 
-            m_objCommon.WriteEventLog(Me.Name, "frmMain_Load", "フォームロードイベント終了", 2)
+            m_objCommon.WriteEventLog(Me.Name, "frmMain_Load", "フォームロードイベント終了", clsCommon.E_LogWriteFlag.DEF_FORM)
 
         Catch ex As Exception
             m_objMsgInfo.SearchMsg("03000", objMsg)
@@ -494,7 +494,7 @@ EXIT_FUNCTION:
         ' BcdClose and hiding the input panel are in Finally, so they run even if a printer Close
         ' throws.
         Try
-            m_objCommon.WriteEventLog(Me.Name, "frmMain_Closed", "フォームクローズイベント開始", 2)
+            m_objCommon.WriteEventLog(Me.Name, "frmMain_Closed", "フォームクローズイベント開始", clsCommon.E_LogWriteFlag.DEF_FORM)
 
             ' Only the printer class that Initialize set up for this PrintKind is closed. A close
             ' failure is only logged, since the form is already closed.
@@ -536,7 +536,7 @@ EXIT_FUNCTION:
             BcdClose()
             'キーボード閉じる
             m_objInputPanel.Enabled = False
-            m_objCommon.WriteEventLog(Me.Name, "frmMain_Closed", "フォームクローズイベント終了", 2)
+            m_objCommon.WriteEventLog(Me.Name, "frmMain_Closed", "フォームクローズイベント終了", clsCommon.E_LogWriteFlag.DEF_FORM)
         End Try
 
     End Sub
@@ -553,7 +553,7 @@ EXIT_FUNCTION:
         Dim intRtn As Integer
         Dim objMsg As New clsMsg
         Try
-            m_objCommon.WriteEventLog(Me.Name, "btnPrint_Click", "現品票印刷ボタン押下イベント開始", 4)
+            m_objCommon.WriteEventLog(Me.Name, "btnPrint_Click", "現品票印刷ボタン押下イベント開始", clsCommon.E_LogWriteFlag.DEF_EVENT)
 
             '商品コードが未設定の場合、処理を終了し商品コード未設定を知らせるメッセージを表示
 
@@ -676,7 +676,7 @@ EXIT_FUNCTION:
             End Select
 
             btnPrint.Enabled = True
-            m_objCommon.WriteEventLog(Me.Name, "btnPrint_Click", "現品票印刷ボタン押下イベント終了", 4)
+            m_objCommon.WriteEventLog(Me.Name, "btnPrint_Click", "現品票印刷ボタン押下イベント終了", clsCommon.E_LogWriteFlag.DEF_EVENT)
 
         Catch ex As Exception
             m_objMsgInfo.SearchMsg("03002", objMsg)
@@ -709,7 +709,7 @@ EXIT_FUNCTION:
         Try
             'txtBarcodeRead.Textから１４バイトのメーカーナンバーと数量を切り出し"txtBarcodeRead_TextChanged"の関数内でm_objData.MakerNo、m_objData.Amount(数量)にセット
 
-            m_objCommon.WriteEventLog(Me.Name, "txtBarcodeRead_TextChanged", "バーコード読み込みテキストボックステキスト変更イベント開始", 4)
+            m_objCommon.WriteEventLog(Me.Name, "txtBarcodeRead_TextChanged", "バーコード読み込みテキストボックステキスト変更イベント開始", clsCommon.E_LogWriteFlag.DEF_EVENT)
 
             '商品情報クラス実体生成
             m_objData = New clsData
@@ -807,7 +807,7 @@ EXIT_FUNCTION:
                 End If
             End If
 
-            m_objCommon.WriteEventLog(Me.Name, "txtBarcodeRead_TextChanged", "バーコード読み込みテキストボックステキスト変更イベント終了", 4)
+            m_objCommon.WriteEventLog(Me.Name, "txtBarcodeRead_TextChanged", "バーコード読み込みテキストボックステキスト変更イベント終了", clsCommon.E_LogWriteFlag.DEF_EVENT)
 
         Catch ex As Exception
             m_objMsgInfo.SearchMsg("03003", objMsg)
@@ -850,7 +850,7 @@ EXIT_FUNCTION:
         Dim objMsg As New clsMsg
 
         Try
-            m_objCommon.WriteEventLog(Me.Name, "txtAmount_LostFocus", "数量テキストボックスフォーカス喪失イベント開始", 4)
+            m_objCommon.WriteEventLog(Me.Name, "txtAmount_LostFocus", "数量テキストボックスフォーカス喪失イベント開始", clsCommon.E_LogWriteFlag.DEF_EVENT)
 
             ' An empty or out-of-range quantity puts focus back in the box, so focus cannot leave
             ' until 1 to 9999 is entered. The box is also empty right after a scan fails, so
@@ -875,7 +875,7 @@ EXIT_FUNCTION:
             'OK
             m_objData.Amount = CInt(Me.txtAmount.Text)
 
-            m_objCommon.WriteEventLog(Me.Name, "txtAmount_LostFocus", "数量テキストボックスフォーカス喪失イベント終了", 4)
+            m_objCommon.WriteEventLog(Me.Name, "txtAmount_LostFocus", "数量テキストボックスフォーカス喪失イベント終了", clsCommon.E_LogWriteFlag.DEF_EVENT)
 
         Catch ex As Exception
             m_objMsgInfo.SearchMsg("03004", objMsg)

@@ -103,7 +103,7 @@ Public Class frmSetting
     Private Sub btnSet_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSet.Click
         Dim lngResult As Integer = 0
         Dim objMsg As New IdentificationTag.clsMsg
-        Const strfilename = "\Program Files\IdentificationTag\SetupInfo.xml"
+        Const strfilename = IdentificationTag.clsCommon.DEF_APP_FOLDER & "\" & IdentificationTag.clsCommon.DEF_SETUP_FILE_NAME
 
         'Setup Info readˆ—
         lngResult = m_objSetupInfo.LoadSetupInfoData(strfilename, objMsg)

@@ -109,7 +109,7 @@ Public Class clsCommon
                 strNowDateTime = Date.Now
                 ' The date goes into the file name, so a new log file is started each day and the
                 ' lines of one day go to the same file.
-                strFileName = Format(strNowDateTime, "yyyyMMdd") & "_Event.log"
+                strFileName = Format(strNowDateTime, "yyyyMMdd") & "_" & DEF_EVENT_LOG_FILE_NAME
                 strFilePath = DEF_APP_FOLDER & "\" & DEF_EVENT_LOG_FOLDER & "\"
                 strWriteString = "クラス名：" & strClassName & " メソッド／イベント名：" & strMethodEventName & " メソッド／イベント内容：" & strWriteLogData
                 lngRet = WriteLog(strFilePath, strFileName, strWriteString)
@@ -179,10 +179,8 @@ Public Class clsCommon
         WriteErrLog = 1
         Try
             strNowDateTime = Date.Now
-            strFileName = Format(strNowDateTime, "yyyyMMdd") & "_Error.log"
-            ' This literal equals DEF_APP_FOLDER & "\" & DEF_ERR_LOG_FOLDER & "\". Keep the two in
-            ' step if either constant changes.
-            strFilePath = "\Program Files\IdentificationTag\ErrorLog\"
+            strFileName = Format(strNowDateTime, "yyyyMMdd") & "_" & DEF_ERR_LOG_FILE_NAME
+            strFilePath = DEF_APP_FOLDER & "\" & DEF_ERR_LOG_FOLDER & "\"
             strWriteString = "クラス名：" & strClassName & " メソッド／イベント名：" & strMethodEventName & " エラー内容：" & strWriteLogData
             lngRet = WriteLog(strFilePath, strFileName, strWriteString)
             If lngRet <> E_RtnValue.DEF_OK Then
