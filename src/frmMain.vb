@@ -270,8 +270,6 @@ EXIT_FUNCTION:
     ' Return      : Integer - 0:正常 , 1:異常
     '================================================================================
     Private Function SetObjectColor(ByRef objMsg As clsMsg) As Integer
-        Dim strFuncName As String = ""
-        Dim intRtn As Integer = False
         SetObjectColor = 1
 
         ' Color.FromArgb throws for any colour component outside 0 to 255. One bad value from the
@@ -348,7 +346,6 @@ EXIT_FUNCTION:
     ' Return      : Integer - 0:正常 , 1:異常
     '================================================================================
     Private Function SetDispData(ByRef objMsg As clsMsg) As Integer
-        Dim intRtn As Integer = 0
         SetDispData = 1
         Try
             Me.lblProductCode.Text = m_objData.CompanyNo
@@ -375,7 +372,6 @@ EXIT_FUNCTION:
     ' Return      : Integer - 0:正常, 1:異常
     '================================================================================
     Private Function ClearDispData(ByRef objMsg As clsMsg) As Integer
-        Dim intRtn As Integer = False
         ClearDispData = 1
         Try
             ' Only the display is emptied here. m_objData is replaced separately by the caller,

@@ -20,7 +20,6 @@ Public Class clsCheck
     ''' failure path.
     ''' </summary>
     Public Function InputCheckNumericRange(ByVal decLowerValue As Decimal, ByVal decUpperValue As Decimal, ByVal strCheckValue As String, ByVal intDecimalFlag As Integer, ByVal strObjName As String, ByRef objMsg As clsMsg) As Integer
-        Dim strMethodEventName As String = ""
         InputCheckNumericRange = 1
         Try
             '数値チェック
@@ -71,7 +70,6 @@ Public Class clsCheck
     End Function
 
     Public Function InputCheckChar(ByVal strCheckValue As String, ByVal strObjName As String, ByRef objMsg As clsMsg) As Integer
-        Dim strMethodEventName As String = ""
         Dim i As Integer
         InputCheckChar = 1
         Try

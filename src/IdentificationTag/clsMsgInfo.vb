@@ -40,7 +40,6 @@ Public Class clsMsgInfo
     ''' <returns>0：OK、1：NG</returns>
     Public Function LoadMsgInfoData(ByVal strPath As String, ByRef objMsg As clsMsg) As Integer
         Dim xdRoot As XmlElement
-        Dim ndApp As XmlNode
         Dim ndMsgInfoList As XmlNode
         Dim intRet As Integer
         LoadMsgInfoData = 1
@@ -52,7 +51,6 @@ Public Class clsMsgInfo
             xdRoot = Me.DocumentElement
             ' The first MsgList element is used. If none exists, Item(0) is Nothing and
             ' LoadMsgInfo fails, which gives a result of 1.
-            ndApp = Me.GetElementsByTagName("IdentificationTag").Item(0)
             ndMsgInfoList = xdRoot.GetElementsByTagName("MsgList").Item(0)
 
             'メッセージ一覧をメモリに展開

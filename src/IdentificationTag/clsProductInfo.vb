@@ -39,14 +39,12 @@ Namespace IdentificationTag
         Public Function LoadProductInfoData(ByVal strPath As String, ByRef objMsg As clsMsg) As Integer
             Try
                 Dim intRet As Integer
-                Dim ndIdentificationTag As XmlNode
                 Dim ndProductInfoList As XmlNode
                 Dim eleRoot As XmlElement
 
                 Me.Load(strPath)
                 eleRoot = Me.DocumentElement
 
-                ndIdentificationTag = Me.GetElementsByTagName("IdentificationTag")(0)
                 ' If the file has no ProductInfoList element this is Nothing. LoadProductInfo then
                 ' fails with message 03009 and the method returns 1.
                 ndProductInfoList = eleRoot.GetElementsByTagName("ProductInfoList")(0)
@@ -106,7 +104,6 @@ Namespace IdentificationTag
 
         Public Function SearchData(ByRef objData As clsData, ByRef objMsg As clsMsg) As Integer
             Dim objtmpData As clsData
-            Dim intRecCount As Integer = 0
             Dim intCount As Integer = 0
 
             Try
