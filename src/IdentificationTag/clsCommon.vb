@@ -33,13 +33,13 @@ Public Class clsCommon
     ''' <remarks>
     ''' DEF_OK（0）：正常終了
     ''' DEF_NG（1）：エラー
-    ''' DEF_WARNINNG（2）：警告
+    ''' DEF_WARNING（2）：警告
     ''' DEF_CANCEL（3）：キャンセル処理
     ''' </remarks>
     Public Enum E_RtnValue
         DEF_OK = 0
         DEF_NG = 1
-        DEF_WARNINNG = 2
+        DEF_WARNING = 2
         DEF_CANCEL = 3
     End Enum
 #End Region

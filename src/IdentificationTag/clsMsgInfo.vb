@@ -128,15 +128,15 @@ Public Class clsMsgInfo
     Public Function SearchMsg(ByVal strMsgNo As String, ByRef objMsg As clsMsg) As Integer
         Dim objMsgKeep As clsMsg
         Dim i As Integer
-        Dim intSreachMax As Integer = 0
+        Dim intSearchMax As Integer = 0
         SearchMsg = 1
 
         Try
             objMsgKeep = New clsMsg
-            intSreachMax = Me.m_objMsgList.Count - 1
+            intSearchMax = Me.m_objMsgList.Count - 1
             ' This is a linear scan in load order, so when a MsgNo appears twice the earliest
             ' entry wins.
-            For i = 0 To intSreachMax
+            For i = 0 To intSearchMax
                 objMsgKeep = DirectCast(Me.m_objMsgList.GetByIndex(i), clsMsg)
                 If strMsgNo = objMsgKeep.MsgNo Then
                     ' The caller gets a copy so that its edits do not change the list entry.

@@ -204,7 +204,7 @@ Namespace IdentificationTag
             Dim ndIdentificationTag As XmlNode
             Dim ndDATA As XmlNode
             Dim ndCOLOR As XmlNode
-            Dim ndFromBackColor As XmlNode
+            Dim ndFormBackColor As XmlNode
             Dim ndButtonBackColor As XmlNode
             Dim ndFocusColor As XmlNode
             Dim ndTextBackColor As XmlNode
@@ -233,10 +233,10 @@ Namespace IdentificationTag
                 ' whole load.
                 ndCOLOR = eleRoot.GetElementsByTagName("COLOR")(0)
                 ' SelectSingleNode with a plain name looks only at direct children of COLOR.
-                ndFromBackColor = ndCOLOR.SelectSingleNode("FormBackColor")
-                m_objFormBackColor.Red = m_objCommon.GetAttrStr(ndFromBackColor, "RED")
-                m_objFormBackColor.Green = m_objCommon.GetAttrStr(ndFromBackColor, "GREEN")
-                m_objFormBackColor.Blue = m_objCommon.GetAttrStr(ndFromBackColor, "BLUE")
+                ndFormBackColor = ndCOLOR.SelectSingleNode("FormBackColor")
+                m_objFormBackColor.Red = m_objCommon.GetAttrStr(ndFormBackColor, "RED")
+                m_objFormBackColor.Green = m_objCommon.GetAttrStr(ndFormBackColor, "GREEN")
+                m_objFormBackColor.Blue = m_objCommon.GetAttrStr(ndFormBackColor, "BLUE")
                 ndButtonBackColor = ndCOLOR.SelectSingleNode("ButtonBackColor")
                 m_objButtonBackColor.Red = m_objCommon.GetAttrStr(ndButtonBackColor, "RED")
                 m_objButtonBackColor.Green = m_objCommon.GetAttrStr(ndButtonBackColor, "GREEN")
