@@ -38,7 +38,7 @@ Partial Class frmMain
         Me.picNorlevel = New System.Windows.Forms.PictureBox
         Me.lblMsg = New System.Windows.Forms.Label
         Me.lblSelectedPrinter = New System.Windows.Forms.Label
-        Me.Label1 = New System.Windows.Forms.Label
+        Me.lblSelectedPrinterTitle = New System.Windows.Forms.Label
         Me.pnlItem.SuspendLayout()
         Me.SuspendLayout()
         '
@@ -187,13 +187,13 @@ Partial Class frmMain
         Me.lblSelectedPrinter.Size = New System.Drawing.Size(68, 15)
         Me.lblSelectedPrinter.TextAlign = System.Drawing.ContentAlignment.TopCenter
         '
-        'Label1
+        'lblSelectedPrinterTitle
         '
-        Me.Label1.Font = New System.Drawing.Font("Tahoma", 8.0!, System.Drawing.FontStyle.Regular)
-        Me.Label1.Location = New System.Drawing.Point(173, 0)
-        Me.Label1.Name = "Label1"
-        Me.Label1.Size = New System.Drawing.Size(63, 13)
-        Me.Label1.Text = "使用プリンタ"
+        Me.lblSelectedPrinterTitle.Font = New System.Drawing.Font("Tahoma", 8.0!, System.Drawing.FontStyle.Regular)
+        Me.lblSelectedPrinterTitle.Location = New System.Drawing.Point(173, 0)
+        Me.lblSelectedPrinterTitle.Name = "lblSelectedPrinterTitle"
+        Me.lblSelectedPrinterTitle.Size = New System.Drawing.Size(63, 13)
+        Me.lblSelectedPrinterTitle.Text = "使用プリンタ"
         '
         'frmMain
         '
@@ -202,7 +202,7 @@ Partial Class frmMain
         Me.AutoScroll = True
         Me.BackColor = System.Drawing.SystemColors.ActiveCaptionText
         Me.ClientSize = New System.Drawing.Size(238, 292)
-        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.lblSelectedPrinterTitle)
         Me.Controls.Add(Me.lblSelectedPrinter)
         Me.Controls.Add(Me.btnPrint)
         Me.Controls.Add(Me.pnlItem)
@@ -234,6 +234,6 @@ Partial Class frmMain
     Friend WithEvents picNorlevel As System.Windows.Forms.PictureBox
     Friend WithEvents lblMsg As System.Windows.Forms.Label
     Friend WithEvents lblSelectedPrinter As System.Windows.Forms.Label
-    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents lblSelectedPrinterTitle As System.Windows.Forms.Label
 
 End Class

@@ -20,25 +20,25 @@ Partial Class frmSetting
     ' À– ™‰B
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.Label1 = New System.Windows.Forms.Label
+        Me.lblSelectedPrinterTitle = New System.Windows.Forms.Label
         Me.lblSelectedPrinter = New System.Windows.Forms.Label
-        Me.Label2 = New System.Windows.Forms.Label
+        Me.lblSelectPrinterTitle = New System.Windows.Forms.Label
         Me.cmbSelectPrinter = New System.Windows.Forms.ComboBox
         Me.btnSet = New System.Windows.Forms.Button
         Me.btnCancel = New System.Windows.Forms.Button
-        Me.Label3 = New System.Windows.Forms.Label
-        Me.Label4 = New System.Windows.Forms.Label
+        Me.lblNotice = New System.Windows.Forms.Label
+        Me.lblCOMPortSettingTitle = New System.Windows.Forms.Label
         Me.lblCOMPortSetting = New System.Windows.Forms.Label
-        Me.Label6 = New System.Windows.Forms.Label
+        Me.lblCOMPortSelectTitle = New System.Windows.Forms.Label
         Me.cmbCOMPortSelect = New System.Windows.Forms.ComboBox
         Me.SuspendLayout()
         '
-        'Label1
+        'lblSelectedPrinterTitle
         '
-        Me.Label1.Location = New System.Drawing.Point(1, 2)
-        Me.Label1.Name = "Label1"
-        Me.Label1.Size = New System.Drawing.Size(175, 18)
-        Me.Label1.Text = "使用プリンタ現設定値"
+        Me.lblSelectedPrinterTitle.Location = New System.Drawing.Point(1, 2)
+        Me.lblSelectedPrinterTitle.Name = "lblSelectedPrinterTitle"
+        Me.lblSelectedPrinterTitle.Size = New System.Drawing.Size(175, 18)
+        Me.lblSelectedPrinterTitle.Text = "使用プリンタ現設定値"
         '
         'lblSelectedPrinter
         '
@@ -47,12 +47,12 @@ Partial Class frmSetting
         Me.lblSelectedPrinter.Name = "lblSelectedPrinter"
         Me.lblSelectedPrinter.Size = New System.Drawing.Size(230, 20)
         '
-        'Label2
+        'lblSelectPrinterTitle
         '
-        Me.Label2.Location = New System.Drawing.Point(4, 44)
-        Me.Label2.Name = "Label2"
-        Me.Label2.Size = New System.Drawing.Size(93, 15)
-        Me.Label2.Text = "プリンタ選択"
+        Me.lblSelectPrinterTitle.Location = New System.Drawing.Point(4, 44)
+        Me.lblSelectPrinterTitle.Name = "lblSelectPrinterTitle"
+        Me.lblSelectPrinterTitle.Size = New System.Drawing.Size(93, 15)
+        Me.lblSelectPrinterTitle.Text = "プリンタ選択"
         '
         'cmbSelectPrinter
         '
@@ -83,22 +83,22 @@ Partial Class frmSetting
         Me.btnCancel.TabIndex = 6
         Me.btnCancel.Text = "キャンセル"
         '
-        'Label3
+        'lblNotice
         '
-        Me.Label3.BackColor = System.Drawing.Color.Yellow
-        Me.Label3.Font = New System.Drawing.Font("Tahoma", 9.0!, System.Drawing.FontStyle.Regular)
-        Me.Label3.Location = New System.Drawing.Point(0, 153)
-        Me.Label3.Name = "Label3"
-        Me.Label3.Size = New System.Drawing.Size(238, 80)
-        Me.Label3.Text = "<注意>" & vbCrLf & "「設定」ボタンをクリックすると現設定値を" & vbCrLf & "選択されたプリンタに変更後、プログラムは" & vbCrLf & "終了します。" & vbCrLf & "プログラムを立ち上げ直して下さい。" & vbCrLf
+        Me.lblNotice.BackColor = System.Drawing.Color.Yellow
+        Me.lblNotice.Font = New System.Drawing.Font("Tahoma", 9.0!, System.Drawing.FontStyle.Regular)
+        Me.lblNotice.Location = New System.Drawing.Point(0, 153)
+        Me.lblNotice.Name = "lblNotice"
+        Me.lblNotice.Size = New System.Drawing.Size(238, 80)
+        Me.lblNotice.Text = "<注意>" & vbCrLf & "「設定」ボタンをクリックすると現設定値を" & vbCrLf & "選択されたプリンタに変更後、プログラムは" & vbCrLf & "終了します。" & vbCrLf & "プログラムを立ち上げ直して下さい。" & vbCrLf
         '
-        'Label4
+        'lblCOMPortSettingTitle
         '
-        Me.Label4.Location = New System.Drawing.Point(0, 95)
-        Me.Label4.Name = "Label4"
-        Me.Label4.Size = New System.Drawing.Size(129, 18)
-        Me.Label4.Text = "COMﾎﾟｰﾄ現設定値"
-        Me.Label4.TextAlign = System.Drawing.ContentAlignment.TopRight
+        Me.lblCOMPortSettingTitle.Location = New System.Drawing.Point(0, 95)
+        Me.lblCOMPortSettingTitle.Name = "lblCOMPortSettingTitle"
+        Me.lblCOMPortSettingTitle.Size = New System.Drawing.Size(129, 18)
+        Me.lblCOMPortSettingTitle.Text = "COMﾎﾟｰﾄ現設定値"
+        Me.lblCOMPortSettingTitle.TextAlign = System.Drawing.ContentAlignment.TopRight
         '
         'lblCOMPortSetting
         '
@@ -108,13 +108,13 @@ Partial Class frmSetting
         Me.lblCOMPortSetting.Size = New System.Drawing.Size(99, 20)
         Me.lblCOMPortSetting.TextAlign = System.Drawing.ContentAlignment.TopCenter
         '
-        'Label6
+        'lblCOMPortSelectTitle
         '
-        Me.Label6.Location = New System.Drawing.Point(12, 122)
-        Me.Label6.Name = "Label6"
-        Me.Label6.Size = New System.Drawing.Size(117, 18)
-        Me.Label6.Text = "COMﾎﾟｰﾄ選択"
-        Me.Label6.TextAlign = System.Drawing.ContentAlignment.TopRight
+        Me.lblCOMPortSelectTitle.Location = New System.Drawing.Point(12, 122)
+        Me.lblCOMPortSelectTitle.Name = "lblCOMPortSelectTitle"
+        Me.lblCOMPortSelectTitle.Size = New System.Drawing.Size(117, 18)
+        Me.lblCOMPortSelectTitle.Text = "COMﾎﾟｰﾄ選択"
+        Me.lblCOMPortSelectTitle.TextAlign = System.Drawing.ContentAlignment.TopRight
         '
         'cmbCOMPortSelect
         '
@@ -141,16 +141,16 @@ Partial Class frmSetting
         Me.AutoScroll = True
         Me.ClientSize = New System.Drawing.Size(238, 275)
         Me.Controls.Add(Me.cmbCOMPortSelect)
-        Me.Controls.Add(Me.Label6)
+        Me.Controls.Add(Me.lblCOMPortSelectTitle)
         Me.Controls.Add(Me.lblCOMPortSetting)
-        Me.Controls.Add(Me.Label4)
-        Me.Controls.Add(Me.Label3)
+        Me.Controls.Add(Me.lblCOMPortSettingTitle)
+        Me.Controls.Add(Me.lblNotice)
         Me.Controls.Add(Me.btnCancel)
         Me.Controls.Add(Me.btnSet)
         Me.Controls.Add(Me.cmbSelectPrinter)
-        Me.Controls.Add(Me.Label2)
+        Me.Controls.Add(Me.lblSelectPrinterTitle)
         Me.Controls.Add(Me.lblSelectedPrinter)
-        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.lblSelectedPrinterTitle)
         Me.MaximizeBox = False
         Me.MinimizeBox = False
         Me.Name = "frmSetting"
@@ -158,15 +158,15 @@ Partial Class frmSetting
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents lblSelectedPrinterTitle As System.Windows.Forms.Label
     Friend WithEvents lblSelectedPrinter As System.Windows.Forms.Label
-    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents lblSelectPrinterTitle As System.Windows.Forms.Label
     Friend WithEvents cmbSelectPrinter As System.Windows.Forms.ComboBox
     Friend WithEvents btnSet As System.Windows.Forms.Button
     Friend WithEvents btnCancel As System.Windows.Forms.Button
-    Friend WithEvents Label3 As System.Windows.Forms.Label
-    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents lblNotice As System.Windows.Forms.Label
+    Friend WithEvents lblCOMPortSettingTitle As System.Windows.Forms.Label
     Friend WithEvents lblCOMPortSetting As System.Windows.Forms.Label
-    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents lblCOMPortSelectTitle As System.Windows.Forms.Label
     Friend WithEvents cmbCOMPortSelect As System.Windows.Forms.ComboBox
 End Class
