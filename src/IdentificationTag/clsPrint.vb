@@ -325,7 +325,7 @@ Public Class clsPrintSanEi
             CommandByte(byteCommandD)
 
             ' byteCommandD is reused, and each send transmits whatever bytes 2 and 3 hold at that
-            ' moment. When only byte 2 changes, byte 3 keeps its last value. At 312, for example,
+            ' moment. When only byte 2 changes, byte 3 keeps its last value. At the last send below,
             ' the bytes sent are 13 44 0C 03 because byte 3 is still 03. Reordering these
             ' assignments changes what is printed.
             byteCommandD(2) = &H1
@@ -580,7 +580,7 @@ Public Class clsPrintSanEi
 
             'バーコード設定
             ReDim byteBarcodeMargin(3)
-            ' The four barcode settings are sent before the barcode data at 571 so that they apply
+            ' The four barcode settings are sent before the barcode data below so that they apply
             ' to it.
             byteBarcodeMargin(0) = &H1D
             byteBarcodeMargin(1) = &H4C
